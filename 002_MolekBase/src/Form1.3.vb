@@ -6,14 +6,6 @@ Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Doubles single quotes so the value can sit inside a quoted SQL literal; concatenating with
-    ''' an empty string turns Nothing into an empty string first.
-    ''' </summary>
-    Private Function varen_niz(ByVal vrednost As Object) As String
-        Return CStr(vrednost & "").Replace("'", "''")
-    End Function
-
-    ''' <summary>
     ''' Builds the export in izvoz: a fixed-width count header, a "0" line, the column names, one
     ''' tab-separated row per grid row, then "END".
     ''' </summary>

@@ -255,10 +255,4 @@ Partial Public Class Form1
             End If
         Next
     End Sub
-
-    Private Function sql_niz(ByVal vrednost As Object) As String
-        ' Appending "" turns Nothing into an empty string. Doubling each single quote keeps the
-        ' value inside the SQL string literal, so O'Hara becomes O''Hara.
-        Return CStr(vrednost & "").Replace("'", "''")
-    End Function
 End Class

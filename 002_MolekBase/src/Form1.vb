@@ -90,6 +90,9 @@ Partial Public Class Form1
 
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         funkcije.osnovne_nastavitve()
+        ' Molecular_Data holds 8 descriptive columns, so locus1_1 is column 8 and locus1_2 column 9.
+        zac_podatka_1 = 8
+        zac_podatka_2 = 9
         osn_sifranti()
         'da vem, v katerem jeziku sem
         izbrani_jezik = "SL"

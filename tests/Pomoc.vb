@@ -1,0 +1,68 @@
+Imports System.Data.Common
+Imports System.IO
+Imports System.Reflection
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+' Starts a program's Form1 on a fresh database made from both parts' schemas and sample rows,
+' as the two programs share one database.
+Public MustInherit Class Pomoc
+    Implements IDisposable
+
+    Protected ReadOnly Okno As Form
+    Private ReadOnly Datoteka As String = Path.GetTempFileName()
+
+    Protected Sub New(ByVal okno As Func(Of Form))
+        Dim koren As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../.."))
+        Using povezava As DbConnection = DbProviderFactories.GetFactory("Mono.Data.Sqlite").CreateConnection()
+            povezava.ConnectionString = "Data Source=" & Datoteka
+            povezava.Open()
+            For Each skripta In {"001_Ralderen/baza/baza.sql", "stubs/ralderen_vzorec.sql", "002_MolekBase/baza/baza.sql", "stubs/molekbase_vzorec.sql"}
+                Using ukaz As DbCommand = povezava.CreateCommand()
+                    ukaz.CommandText = File.ReadAllText(Path.Combine(koren, skripta))
+                    ukaz.ExecuteNonQuery()
+                End Using
+            Next
+        End Using
+        Environment.SetEnvironmentVariable("BAZA", Datoteka)
+        Me.Okno = okno()
+        Me.Okno.Show()
+    End Sub
+
+    Protected Function Kontrola(ByVal ime As String) As Control
+        Return Okno.Controls.Find(ime, True)(0)
+    End Function
+
+    Protected Function Besedilo(ByVal ime As String) As String
+        Return Kontrola(ime).Text
+    End Function
+
+    Protected Sub Klikni(ByVal ParamArray imena() As String)
+        For Each ime In imena
+            DirectCast(Kontrola(ime), Button).PerformClick()
+        Next
+    End Sub
+
+    ' Raises a protected event handler (OnClick, OnDoubleClick) as the control itself would.
+    Protected Sub Sprozi(ByVal ime As String, ByVal dogodek As String)
+        Kontrola(ime).GetType().GetMethod(dogodek, BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, {GetType(EventArgs)}, Nothing).Invoke(Kontrola(ime), {EventArgs.Empty})
+    End Sub
+
+    Protected Sub Izberi(ByVal seznam As String, ByVal vrednost As String)
+        DirectCast(Kontrola(seznam), ComboBox).SelectedValue = vrednost
+    End Sub
+
+    Protected Function Vrstice() As String()
+        Dim tabela = DirectCast(Kontrola("tabela"), DataGridView)
+        Return Enumerable.Range(0, tabela.RowCount - 1).Select(Function(i) CStr(tabela.Rows(i).Cells(0).Value)).ToArray()
+    End Function
+
+    Protected Function Seznam(ByVal ime As String) As String()
+        Return DirectCast(Kontrola(ime), ComboBox).Items.Cast(Of DataRowView)().Select(Function(v) CStr(v("naziv"))).ToArray()
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Okno.Dispose()
+        File.Delete(Datoteka)
+    End Sub
+End Class

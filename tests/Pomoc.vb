@@ -11,9 +11,9 @@ Public MustInherit Class Pomoc
 
     Protected ReadOnly Okno As Form
     Private ReadOnly Datoteka As String = Path.GetTempFileName()
+    Private Shared ReadOnly koren As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../.."))
 
     Protected Sub New(ByVal okno As Func(Of Form))
-        Dim koren As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../.."))
         Using povezava As DbConnection = DbProviderFactories.GetFactory("Mono.Data.Sqlite").CreateConnection()
             povezava.ConnectionString = "Data Source=" & Datoteka
             povezava.Open()
@@ -59,6 +59,11 @@ Public MustInherit Class Pomoc
 
     Protected Function Seznam(ByVal ime As String) As String()
         Return DirectCast(Kontrola(ime), ComboBox).Items.Cast(Of DataRowView)().Select(Function(v) CStr(v("naziv"))).ToArray()
+    End Function
+
+    ' The exact text that an export should give for the sample rows, from tests/pricakovano.
+    Protected Shared Function Pricakovano(ByVal ime As String) As String
+        Return File.ReadAllText(Path.Combine(koren, "tests/pricakovano", ime & ".txt")).Replace(vbLf, vbCrLf)
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose

@@ -15,4 +15,96 @@ Public Class RalderenTests
         Klikni("Button12", "Button1")
         Assert.Equal({"R03", "R04"}, Vrstice())
     End Sub
+
+    <Fact>
+    Public Sub Filter_z_oklepaji_IN_ALI_in_samo_aktivnimi()
+        Izberi("list_populacija", "JES1")
+        Izberi("list_drzava", "HR")
+        Izberi("list_vrsta", "Fraxinus angustifolia")
+        Izberi("list_leto", "2010")
+        Klikni("Button22", "Button11", "Button25", "Button12", "Button23", "Button24", "Button13", "Button24", "Button14")
+        Dim kriteriji = DirectCast(Kontrola("list_kriteriji"), ListBox)
+        ' A double-click removes the selected item; the first item goes the same way.
+        For Each odvec In {8, 7}
+            kriteriji.SelectedIndex = odvec
+            Sprozi("list_kriteriji", "OnDoubleClick")
+        Next
+        Assert.Equal({" ( ", " populacija ='JES1' ", " or ", " drzava ='HR' ", " ) ", " and ", " drevesna_vrsta ='Fraxinus angustifolia' "}, kriteriji.Items.Cast(Of String)())
+        DirectCast(Kontrola("CheckBox1"), CheckBox).Checked = True
+        Klikni("Button1")
+        Assert.Equal({"R01", "R02", "R03"}, Vrstice())
+        Klikni("Button10")
+        Assert.False(Kontrola("GroupBox1").Visible)
+        Klikni("Button10")
+        Assert.True(Kontrola("GroupBox1").Visible)
+    End Sub
+
+    ' The header names all 11 loci that each row holds.
+    <Fact>
+    Public Sub Structure_izvoz()
+        Klikni("Button1", "Button2")
+        Assert.Equal(Pricakovano("ralderen_structure"), Besedilo("izvoz"))
+    End Sub
+
+    ' Ulmus laevis has 5 locus names, so each row holds 5 loci.
+    <Fact>
+    Public Sub SpaGeDi_izvoz_pod_filtrom()
+        Izberi("list_vrsta", "Ulmus laevis")
+        Klikni("Button13", "Button1", "Button3")
+        Assert.Equal(Pricakovano("ralderen_spagedi"), Besedilo("izvoz"))
+    End Sub
+
+    <Fact>
+    Public Sub Baps_izvoz_samo_aktivnih()
+        DirectCast(Kontrola("CheckBox1"), CheckBox).Checked = True
+        Klikni("Button1", "Button4")
+        Assert.Equal(Pricakovano("ralderen_baps"), Besedilo("izvoz"))
+    End Sub
+
+    ' Ranks count only the alleles of the filtered rows.
+    <Fact>
+    Public Sub Genpop_izvoz_pod_filtrom()
+        Izberi("list_vrsta", "Fraxinus angustifolia")
+        Klikni("Button13", "Button1", "Button5")
+        Assert.Equal(Pricakovano("ralderen_genpop"), Besedilo("izvoz"))
+    End Sub
+
+    ' The first line counts the 2 filtered populations, not the table's 3.
+    <Fact>
+    Public Sub Fstat_izvoz_pod_filtrom()
+        Izberi("list_vrsta", "Fraxinus angustifolia")
+        Klikni("Button13", "Button1", "Button6")
+        Assert.Equal(Pricakovano("ralderen_fstat"), Besedilo("izvoz"))
+    End Sub
+
+    <Fact>
+    Public Sub Arlequin_izvoz()
+        Klikni("Button1", "Button7")
+        Assert.Equal(Pricakovano("ralderen_arlequin"), Besedilo("izvoz"))
+    End Sub
+
+    <Fact>
+    Public Sub Convert_izvoz()
+        Klikni("Button1", "Button15")
+        Assert.Equal(Pricakovano("ralderen_convert"), Besedilo("izvoz"))
+    End Sub
+
+    <Fact>
+    Public Sub P_izprazni_izvoz()
+        Klikni("Button1", "Button7", "Button8")
+        Assert.Equal("", Besedilo("izvoz"))
+    End Sub
+
+    ' O puts the whole text in place of the (empty) selection, so the text stands twice.
+    <Fact>
+    Public Sub O_vstavi_besedilo_na_izbor()
+        Klikni("Button1", "Button7", "Button9")
+        Assert.Equal(Pricakovano("ralderen_arlequin") & Pricakovano("ralderen_arlequin"), Besedilo("izvoz"))
+    End Sub
+
+    <Fact>
+    Public Sub V_mem_kopira_v_odlozisce()
+        Klikni("Button1", "Button7", "Button16")
+        Assert.Equal(Pricakovano("ralderen_arlequin"), Clipboard.GetText())
+    End Sub
 End Class

@@ -36,6 +36,6 @@ CREATE TABLE LOKUS (
 CREATE TABLE POPULACIJA (
   ID_populacije TEXT PRIMARY KEY,
   st_pop INTEGER,
-  os_x REAL,
-  os_y REAL
+  os_x DOUBLE,
+  os_y DOUBLE
 );

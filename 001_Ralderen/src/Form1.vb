@@ -126,6 +126,8 @@ Public Class Form1
         izvoz.Text = izvoz.Text & ukaz & Space(16 - ukaz.Length)
         ukaz = funkcije.izvedi_ukazS("SELECT naziv_lokus10 FROM LOKUS WHERE  ID_drevesne_vrste = '" & niz_sql(tabela.Rows(0).Cells(3).Value) & "'")
         izvoz.Text = izvoz.Text & ukaz & Space(16 - ukaz.Length)
+        ukaz = funkcije.izvedi_ukazS("SELECT naziv_lokus11 FROM LOKUS WHERE  ID_drevesne_vrste = '" & niz_sql(tabela.Rows(0).Cells(3).Value) & "'")
+        izvoz.Text = izvoz.Text & ukaz & Space(16 - ukaz.Length)
 
 
         izvoz.Text = izvoz.Text & ControlChars.NewLine
@@ -304,9 +306,10 @@ Public Class Form1
                 popus = popus & row & Space(8 - row.Length)
             End If
 
-            ' All 11 loci are written whatever noParam is. The two alleles are joined with no
-            ' separator inside one 8-wide field. Example: 152 and 160 give "152160" plus 2 spaces.
-            For d = 0 To 10
+            ' The first noParam loci are written, as many as the header names. The two alleles are
+            ' joined with no separator inside one 8-wide field. Example: 152 and 160 give "152160"
+            ' plus 2 spaces.
+            For d = 0 To noParam - 1
                 ' Only the first allele is checked for missing. When it is "0", the whole locus is
                 ' written as a single "0".
                 If tabela.Rows(indiv).Cells(7 + 2 * d).Value.ToString = "0" Then
@@ -659,8 +662,8 @@ Public Class Form1
 
         Next indiv
         vrstica1 = ""
-        ' This population count runs over the whole PODATKI table; the filter is not applied here.
-        npop = funkcije.podatki("SELECT distinct populacija from podatki").Tables("TABELA").Rows.Count
+        ' Counts distinct populations under the same filter as the grid.
+        npop = funkcije.podatki("SELECT distinct populacija from podatki" & dodatekW).Tables("TABELA").Rows.Count
 
         row = npop.ToString
         vrstica1 = vrstica1 & row & Space(8 - row.Length)

@@ -65,6 +65,6 @@ CREATE TABLE Locus (
 CREATE TABLE Population (
   Population_Code TEXT PRIMARY KEY,
   Population_Number INTEGER,
-  UTM_Axis_x REAL,
-  UTM_Axis_y REAL
+  UTM_Axis_x DOUBLE,
+  UTM_Axis_y DOUBLE
 );

@@ -10,6 +10,8 @@ Public MustInherit Class Pomoc
     Implements IDisposable
 
     Protected ReadOnly Okno As Form
+    Protected ReadOnly Sporocila As New List(Of String)
+    Private WithEvents Zapiralnik As New System.Windows.Forms.Timer With {.Interval = 100}
     Private ReadOnly Datoteka As String = Path.GetTempFileName()
     Private Shared ReadOnly koren As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../.."))
 
@@ -25,8 +27,17 @@ Public MustInherit Class Pomoc
             Next
         End Using
         Environment.SetEnvironmentVariable("BAZA", Datoteka)
+        Zapiralnik.Start()
         Me.Okno = okno()
         Me.Okno.Show()
+    End Sub
+
+    ' A test never waits on a message box: each one is noted and closed.
+    Private Sub Zapiralnik_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Zapiralnik.Tick
+        For Each sporocilo In Application.OpenForms.Cast(Of Form)().Where(Function(f) f IsNot Okno).ToList()
+            Sporocila.Add(CStr(sporocilo.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(sporocilo)))
+            sporocilo.Close()
+        Next
     End Sub
 
     Protected Function Kontrola(ByVal ime As String) As Control
@@ -67,6 +78,7 @@ Public MustInherit Class Pomoc
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        Zapiralnik.Dispose()
         Okno.Dispose()
         File.Delete(Datoteka)
     End Sub

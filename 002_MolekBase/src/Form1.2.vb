@@ -147,10 +147,10 @@ Partial Public Class Form1
             End If
 
             vrstica = vrstica & pom_okp.ToString & Space(8 - pom_okp.ToString.Length)
-            ' Writes 24 loci even though the header names 25. For locus j, the alleles are read
+            ' Writes 25 loci, one under each name of the header. For locus j, the alleles are read
             ' from columns zac_podatka_1 + 2j and zac_podatka_2 + 2j. For example, with starting
             ' columns 4 and 5, locus 3 uses columns 10 and 11.
-            For j = 0 To 23
+            For j = 0 To 24
 
 
                 ' A stored "0" means the allele is missing. "-9" plus 6 spaces keeps the 8-column

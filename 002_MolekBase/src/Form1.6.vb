@@ -194,9 +194,9 @@ Partial Public Class Form1
                     lokus &= " 0   "
                 Else
 
-                    popolna_poizvedba = "SELECT lokus" & (j + 1).ToString & "_1 FROM Molecular_Data WHERE lokus" & (j + 1).ToString & "_1 < " & tabela.Rows(i).Cells(zac_podatka_1 + 2 * j).Value & " and lokus" & (j + 1).ToString & "_1 > 0 " & pogoj & " UNION SELECT lokus" & (j + 1).ToString & "_2 FROM Molecular_Data WHERE lokus" & (j + 1).ToString & "_2 < " & tabela.Rows(i).Cells(zac_podatka_1 + 2 * j).Value & " and lokus" & (j + 1).ToString & "_1 > 0" & pogoj
+                    popolna_poizvedba = "SELECT locus" & (j + 1).ToString & "_1 FROM Molecular_Data WHERE locus" & (j + 1).ToString & "_1 < " & tabela.Rows(i).Cells(zac_podatka_1 + 2 * j).Value & " and locus" & (j + 1).ToString & "_1 > 0 " & pogoj & " UNION SELECT locus" & (j + 1).ToString & "_2 FROM Molecular_Data WHERE locus" & (j + 1).ToString & "_2 < " & tabela.Rows(i).Cells(zac_podatka_1 + 2 * j).Value & " and locus" & (j + 1).ToString & "_1 > 0" & pogoj
                     maks_1 = podatki(popolna_poizvedba).Tables("TABELA").Rows.Count + 1
-                    popolna_poizvedba = "SELECT lokus" & (j + 1).ToString & "_1 FROM Molecular_Data WHERE lokus" & (j + 1).ToString & "_1 < " & tabela.Rows(i).Cells(zac_podatka_1 + 2 * j).Value & " and lokus" & (j + 1).ToString & "_2 > 0 " & pogoj & " UNION SELECT lokus" & (j + 1).ToString & "_2 FROM Molecular_Data WHERE lokus" & (j + 1).ToString & "_2 < " & tabela.Rows(i).Cells(zac_podatka_2 + 2 * j).Value & " and lokus" & (j + 1).ToString & "_2 > 0" & pogoj
+                    popolna_poizvedba = "SELECT locus" & (j + 1).ToString & "_1 FROM Molecular_Data WHERE locus" & (j + 1).ToString & "_1 < " & tabela.Rows(i).Cells(zac_podatka_2 + 2 * j).Value & " and locus" & (j + 1).ToString & "_2 > 0 " & pogoj & " UNION SELECT locus" & (j + 1).ToString & "_2 FROM Molecular_Data WHERE locus" & (j + 1).ToString & "_2 < " & tabela.Rows(i).Cells(zac_podatka_2 + 2 * j).Value & " and locus" & (j + 1).ToString & "_2 > 0" & pogoj
                     maks_2 = podatki(popolna_poizvedba).Tables("TABELA").Rows.Count + 1
 
                     If maks_1 > mx1 Then mx1 = maks_1
@@ -215,11 +215,11 @@ Partial Public Class Form1
         Dim gls As String
         gls = ""
         If ustvari_pogoj = "" Then
-            pomoz1 = podatki("SELECT distinct Populstion_Code FROM Molecular_Data").Tables("TABELA").Rows.Count
+            pomoz1 = podatki("SELECT distinct Population_Code FROM Molecular_Data").Tables("TABELA").Rows.Count
 
             m1 = pomoz1.ToString
         Else
-            pomoz1 = podatki("SELECT distinct Populstion_Code FROM Molecular_Data WHERE " & ustvari_pogoj() & " order by Populstion_Code asc, Sample_ID asc").Tables("TABELA").Rows.Count
+            pomoz1 = podatki("SELECT distinct Population_Code FROM Molecular_Data WHERE " & ustvari_pogoj() & " order by Population_Code asc, Sample_ID asc").Tables("TABELA").Rows.Count
             m1 = pomoz1.ToString
 
         End If

@@ -35,19 +35,11 @@ Public Class MolekBaseTests
         Izberi("list_Country", "HR")
         Izberi("list_leto", "2016")
         Klikni("Button22", "Button11", "Button25", "Button12", "Button23", "Button24", "Button13", "Button24", "Button14")
-        Dim kriteriji = DirectCast(Kontrola("list_kriteriji"), ListBox)
-        For Each odvec In {8, 7}
-            kriteriji.SelectedIndex = odvec
-            Sprozi("list_kriteriji", "OnDoubleClick")
-        Next
-        Assert.Equal({" ( ", " Population_Code ='POP1' ", " or ", " Country ='HR' ", " ) ", " and ", " Species ='Quercus robur' "}, kriteriji.Items.Cast(Of String)())
-        DirectCast(Kontrola("CheckBox1"), CheckBox).Checked = True
+        Assert.Equal({" ( ", " Population_Code ='POP1' ", " or ", " Country ='HR' ", " ) ", " and ", " Species ='Quercus robur' "}, Odstrani(8, 7))
+        Oznaci("CheckBox1")
         Klikni("Button1")
         Assert.Equal({"M01", "M02", "M03"}, Vrstice())
-        Klikni("Button10")
-        Assert.False(Kontrola("GroupBox1").Visible)
-        Klikni("Button10")
-        Assert.True(Kontrola("GroupBox1").Visible)
+        Skrij_in_pokazi_filtre()
     End Sub
 
     ' With an empty grid Structure asks for a refresh, in the chosen language, and exports nothing.
@@ -67,7 +59,7 @@ Public Class MolekBaseTests
 
     <Fact>
     Public Sub SpaGeDi_izvoz_samo_aktivnih()
-        DirectCast(Kontrola("CheckBox1"), CheckBox).Checked = True
+        Oznaci("CheckBox1")
         Klikni("Button1", "Button3")
         Assert.Equal(Pricakovano("molekbase_spagedi"), Besedilo("izvoz"))
     End Sub

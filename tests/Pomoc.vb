@@ -59,6 +59,28 @@ Public MustInherit Class Pomoc
         Kontrola(ime).GetType().GetMethod(dogodek, BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, {GetType(EventArgs)}, Nothing).Invoke(Kontrola(ime), {EventArgs.Empty})
     End Sub
 
+    Protected Sub Oznaci(ByVal ime As String)
+        DirectCast(Kontrola(ime), CheckBox).Checked = True
+    End Sub
+
+    ' A double-click removes the selected criterion, as the user does it.
+    Protected Function Odstrani(ByVal ParamArray indeksi() As Integer) As String()
+        Dim kriteriji = DirectCast(Kontrola("list_kriteriji"), ListBox)
+        For Each indeks In indeksi
+            kriteriji.SelectedIndex = indeks
+            Sprozi("list_kriteriji", "OnDoubleClick")
+        Next
+        Return kriteriji.Items.Cast(Of String)().ToArray()
+    End Function
+
+    ' Button10 hides the filter panel and shows it again.
+    Protected Sub Skrij_in_pokazi_filtre()
+        Klikni("Button10")
+        Assert.False(Kontrola("GroupBox1").Visible)
+        Klikni("Button10")
+        Assert.True(Kontrola("GroupBox1").Visible)
+    End Sub
+
     Protected Sub Izberi(ByVal seznam As String, ByVal vrednost As String)
         DirectCast(Kontrola(seznam), ComboBox).SelectedValue = vrednost
     End Sub

@@ -23,20 +23,11 @@ Public Class RalderenTests
         Izberi("list_vrsta", "Fraxinus angustifolia")
         Izberi("list_leto", "2010")
         Klikni("Button22", "Button11", "Button25", "Button12", "Button23", "Button24", "Button13", "Button24", "Button14")
-        Dim kriteriji = DirectCast(Kontrola("list_kriteriji"), ListBox)
-        ' A double-click removes the selected item; the first item goes the same way.
-        For Each odvec In {8, 7}
-            kriteriji.SelectedIndex = odvec
-            Sprozi("list_kriteriji", "OnDoubleClick")
-        Next
-        Assert.Equal({" ( ", " populacija ='JES1' ", " or ", " drzava ='HR' ", " ) ", " and ", " drevesna_vrsta ='Fraxinus angustifolia' "}, kriteriji.Items.Cast(Of String)())
-        DirectCast(Kontrola("CheckBox1"), CheckBox).Checked = True
+        Assert.Equal({" ( ", " populacija ='JES1' ", " or ", " drzava ='HR' ", " ) ", " and ", " drevesna_vrsta ='Fraxinus angustifolia' "}, Odstrani(8, 7))
+        Oznaci("CheckBox1")
         Klikni("Button1")
         Assert.Equal({"R01", "R02", "R03"}, Vrstice())
-        Klikni("Button10")
-        Assert.False(Kontrola("GroupBox1").Visible)
-        Klikni("Button10")
-        Assert.True(Kontrola("GroupBox1").Visible)
+        Skrij_in_pokazi_filtre()
     End Sub
 
     ' The header names all 11 loci that each row holds.
@@ -56,7 +47,7 @@ Public Class RalderenTests
 
     <Fact>
     Public Sub Baps_izvoz_samo_aktivnih()
-        DirectCast(Kontrola("CheckBox1"), CheckBox).Checked = True
+        Oznaci("CheckBox1")
         Klikni("Button1", "Button4")
         Assert.Equal(Pricakovano("ralderen_baps"), Besedilo("izvoz"))
     End Sub

@@ -88,8 +88,10 @@ Namespace Global.System.Data.OleDb
             Return New OleDbDataReader(Pripravi().ExecuteReader())
         End Function
 
+        ' As in OLE DB, a disposed command lets go of its connection.
         Public Sub Dispose() Implements IDisposable.Dispose
             Ukaz.Dispose()
+            Connection = Nothing
         End Sub
     End Class
 

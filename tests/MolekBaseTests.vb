@@ -42,6 +42,17 @@ Public Class MolekBaseTests
         Skrij_in_pokazi_filtre()
     End Sub
 
+    ' "only active samples" holds for every OR alternative, not only the last one.
+    <Fact>
+    Public Sub Samo_aktivni_veljajo_za_vsak_OR()
+        Izberi("list_Country", "HR")
+        Izberi("list_populacija", "POP1")
+        Klikni("Button12", "Button25", "Button11")
+        Oznaci("CheckBox1")
+        Klikni("Button1")
+        Assert.Equal({"M01", "M02", "M03"}, Vrstice())
+    End Sub
+
     ' With an empty grid Structure asks for a refresh, in the chosen language, and exports nothing.
     <Fact>
     Public Sub Structure_brez_osvezitve_pokaze_sporocilo()
@@ -62,6 +73,9 @@ Public Class MolekBaseTests
         Oznaci("CheckBox1")
         Klikni("Button1", "Button3")
         Assert.Equal(Pricakovano("molekbase_spagedi"), Besedilo("izvoz"))
+        ' With a decimal comma X is cut to a whole number as Y is.
+        V_kulturi("sl-SI", Sub() Klikni("Button3"))
+        Assert.Equal(Pricakovano("molekbase_spagedi"), Besedilo("izvoz"))
     End Sub
 
     <Fact>
@@ -72,6 +86,7 @@ Public Class MolekBaseTests
         Assert.Equal(Pricakovano("molekbase_baps2"), Besedilo("izvoz2"))
     End Sub
 
+    ' A 0 beside a present allele (M02's second locus) is no allele in the ranks.
     <Fact>
     Public Sub Genepop_izvoz_pod_filtrom()
         Izberi("list_Country", "SI")
@@ -85,8 +100,8 @@ Public Class MolekBaseTests
         Assert.Equal(Pricakovano("molekbase_convert"), Besedilo("izvoz"))
     End Sub
 
-    ' Fstat's button is hidden; its handler ranks the alleles of locus1_1 … under the filter and
-    ' counts the filtered populations.
+    ' Fstat's button is hidden; its handler ranks the alleles of locus1_1 … under the filter, where
+    ' M02's 0 is no allele, and counts the filtered populations.
     <Fact>
     Public Sub Fstat_izvoz_pod_filtrom()
         Izberi("list_Country", "SI")
@@ -96,6 +111,21 @@ Public Class MolekBaseTests
         Assert.Equal(Pricakovano("molekbase_fstat"), Besedilo("izvoz"))
     End Sub
 
+    ' An empty allele cell is written as each export's missing value, like a 0.
+    <Fact>
+    Public Sub Prazen_alel_je_manjkajoc()
+        Izvedi("UPDATE Molecular_Data SET locus1_2 = NULL WHERE Sample_Id = 'M01'")
+        Klikni("Button1", "Button2")
+        Assert.Contains("M01             1       106     -9      116", Besedilo("izvoz"))
+        Klikni("Button4")
+        Assert.Contains(vbCrLf & "-9      108     ", Besedilo("izvoz"))
+        Klikni("Button5")
+        Assert.Contains("POP1 ,  0000 ", Besedilo("izvoz"))
+        Sprozi("Button7", "OnClick")
+        Assert.Contains(Space(18) & "?     108", Besedilo("izvoz"))
+    End Sub
+
+    ' NbSamples counts the 3 sample blocks.
     <Fact>
     Public Sub Arlequin_izvoz()
         Klikni("Button1")

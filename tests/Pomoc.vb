@@ -16,20 +16,36 @@ Public MustInherit Class Pomoc
     Private Shared ReadOnly koren As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../.."))
 
     Protected Sub New(ByVal okno As Func(Of Form))
-        Using povezava As DbConnection = DbProviderFactories.GetFactory("Mono.Data.Sqlite").CreateConnection()
-            povezava.ConnectionString = "Data Source=" & Datoteka
-            povezava.Open()
-            For Each skripta In {"001_Ralderen/baza/baza.sql", "stubs/ralderen_vzorec.sql", "002_MolekBase/baza/baza.sql", "stubs/molekbase_vzorec.sql"}
-                Using ukaz As DbCommand = povezava.CreateCommand()
-                    ukaz.CommandText = File.ReadAllText(Path.Combine(koren, skripta))
-                    ukaz.ExecuteNonQuery()
-                End Using
-            Next
-        End Using
+        For Each skripta In {"001_Ralderen/baza/baza.sql", "stubs/ralderen_vzorec.sql", "002_MolekBase/baza/baza.sql", "stubs/molekbase_vzorec.sql"}
+            Izvedi(File.ReadAllText(Path.Combine(koren, skripta)))
+        Next
         Environment.SetEnvironmentVariable("BAZA", Datoteka)
         Zapiralnik.Start()
         Me.Okno = okno()
         Me.Okno.Show()
+    End Sub
+
+    ' Runs SQL on the test's database, as another program writing to it would.
+    Protected Sub Izvedi(ByVal sql As String)
+        Using povezava As DbConnection = DbProviderFactories.GetFactory("Mono.Data.Sqlite").CreateConnection()
+            povezava.ConnectionString = "Data Source=" & Datoteka
+            povezava.Open()
+            Using ukaz As DbCommand = povezava.CreateCommand()
+                ukaz.CommandText = sql
+                ukaz.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
+
+    ' Takes a step under a regional setting such as a user's Windows has, then restores the old one.
+    Protected Sub V_kulturi(ByVal ime As String, ByVal korak As Action)
+        Dim prej = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo(ime)
+        Try
+            korak()
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = prej
+        End Try
     End Sub
 
     ' A test never waits on a message box: each one is noted and closed.

@@ -30,6 +30,17 @@ Public Class RalderenTests
         Skrij_in_pokazi_filtre()
     End Sub
 
+    ' "samo aktivne" holds for every ALI alternative, not only the last one.
+    <Fact>
+    Public Sub Samo_aktivne_veljajo_za_vsak_ALI()
+        Izberi("list_drzava", "HR")
+        Izberi("list_populacija", "JES1")
+        Klikni("Button12", "Button25", "Button11")
+        Oznaci("CheckBox1")
+        Klikni("Button1")
+        Assert.Equal({"R01", "R02", "R03"}, Vrstice())
+    End Sub
+
     ' The header names all 11 loci that each row holds.
     <Fact>
     Public Sub Structure_izvoz()
@@ -43,6 +54,9 @@ Public Class RalderenTests
         Izberi("list_vrsta", "Ulmus laevis")
         Klikni("Button13", "Button1", "Button3")
         Assert.Equal(Pricakovano("ralderen_spagedi"), Besedilo("izvoz"))
+        ' With a decimal comma the coordinates are cut to whole numbers just the same.
+        V_kulturi("sl-SI", Sub() Klikni("Button3"))
+        Assert.Equal(Pricakovano("ralderen_spagedi"), Besedilo("izvoz"))
     End Sub
 
     <Fact>
@@ -52,7 +66,8 @@ Public Class RalderenTests
         Assert.Equal(Pricakovano("ralderen_baps"), Besedilo("izvoz"))
     End Sub
 
-    ' Ranks count only the alleles of the filtered rows.
+    ' Ranks count only the alleles of the filtered rows, and a 0 beside a present allele (R02's
+    ' second locus) is no allele.
     <Fact>
     Public Sub Genpop_izvoz_pod_filtrom()
         Izberi("list_vrsta", "Fraxinus angustifolia")
@@ -68,6 +83,21 @@ Public Class RalderenTests
         Assert.Equal(Pricakovano("ralderen_fstat"), Besedilo("izvoz"))
     End Sub
 
+    ' An empty allele cell is written as each export's missing value, like a 0.
+    <Fact>
+    Public Sub Prazen_alel_je_manjkajoc()
+        Izvedi("UPDATE PODATKI SET lokus1_2 = NULL WHERE ID_osebka = 'R01'")
+        Klikni("Button1", "Button2")
+        Assert.Contains("R01             1       108     -9      114", Besedilo("izvoz"))
+        Klikni("Button4")
+        Assert.Contains(vbCrLf & "-9      108     ", Besedilo("izvoz"))
+        Klikni("Button5")
+        Assert.Contains("JES1 ,  0000 ", Besedilo("izvoz"))
+        Klikni("Button7")
+        Assert.Contains(Space(18) & "?     108", Besedilo("izvoz"))
+    End Sub
+
+    ' NbSamples counts the 3 sample blocks.
     <Fact>
     Public Sub Arlequin_izvoz()
         Klikni("Button1", "Button7")

@@ -147,15 +147,15 @@ Public Class Form1
             popus = popus & ukaz
             popus = popus & Space(8 - ukaz.Length)
             For d = 0 To 10
-                ' A stored allele of "0" means missing. It is written as "-9" plus 6 spaces to
-                ' keep the 8-character field.
-                If tabela.Rows(i).Cells(7 + 2 * d).Value.ToString = "0" Then
+                ' A stored allele of "0" or an empty cell means missing. It is written as "-9" plus 6
+                ' spaces to keep the 8-character field.
+                If tabela.Rows(i).Cells(7 + 2 * d).Value.ToString = "0" Or tabela.Rows(i).Cells(7 + 2 * d).Value.ToString = "" Then
                     popus = popus & "-9" & Space(6)
                 Else
                     popus = popus & tabela.Rows(i).Cells(7 + 2 * d).Value
                     popus = popus & Space(8 - tabela.Rows(i).Cells(7 + 2 * d).Value.ToString.Length)
                 End If
-                If tabela.Rows(i).Cells(8 + 2 * d).Value.ToString = "0" Then
+                If tabela.Rows(i).Cells(8 + 2 * d).Value.ToString = "0" Or tabela.Rows(i).Cells(8 + 2 * d).Value.ToString = "" Then
                     popus = popus & "-9" & Space(6)
                 Else
                     popus = popus & tabela.Rows(i).Cells(8 + 2 * d).Value
@@ -287,8 +287,10 @@ Public Class Form1
             row = funkcije.izvedi_ukazS("SELECT os_x FROM POPULACIJA WHERE  ID_populacije = '" & niz_sql(tabela.Rows(indiv).Cells(1).Value) & "'")
 
             Dim dolzina As Integer
-            ' InStr is 1-based and returns 0 when there is no dot. Substring(0, dolzina - 1) keeps
-            ' only the text before the first dot. Example: "45.87" becomes "45".
+            ' A decimal comma becomes a point first. InStr is 1-based and returns 0 when there is no
+            ' dot. Substring(0, dolzina - 1) keeps only the text before the first dot. Example:
+            ' "45.87" and "45,87" become "45".
+            row = row.Replace(",", ".")
             dolzina = InStr(row, ".")
             If dolzina = 0 Then
                 popus = popus & row & Space(8 - row.Length)
@@ -298,6 +300,7 @@ Public Class Form1
 
             End If
             row = funkcije.izvedi_ukazS("SELECT os_y FROM POPULACIJA WHERE  ID_populacije = '" & niz_sql(tabela.Rows(indiv).Cells(1).Value) & "'")
+            row = row.Replace(",", ".")
             dolzina = InStr(row, ".")
             If dolzina = 0 Then
                 popus = popus & row & Space(8 - row.Length)
@@ -310,9 +313,9 @@ Public Class Form1
             ' joined with no separator inside one 8-wide field. Example: 152 and 160 give "152160"
             ' plus 2 spaces.
             For d = 0 To noParam - 1
-                ' Only the first allele is checked for missing. When it is "0", the whole locus is
-                ' written as a single "0".
-                If tabela.Rows(indiv).Cells(7 + 2 * d).Value.ToString = "0" Then
+                ' Only the first allele is checked for missing. When it is "0" or empty, the whole
+                ' locus is written as a single "0".
+                If tabela.Rows(indiv).Cells(7 + 2 * d).Value.ToString = "0" Or tabela.Rows(indiv).Cells(7 + 2 * d).Value.ToString = "" Then
                     popus = popus & "0" & Space(7)
                 Else
                     popus = popus & tabela.Rows(indiv).Cells(7 + 2 * d).Value
@@ -345,13 +348,13 @@ Public Class Form1
             popus1 = ""
             popus2 = ""
             For d = 0 To 4
-                If tabela.Rows(indiv).Cells(7 + 2 * d).Value.ToString = "0" Then
+                If tabela.Rows(indiv).Cells(7 + 2 * d).Value.ToString = "0" Or tabela.Rows(indiv).Cells(7 + 2 * d).Value.ToString = "" Then
                     popus1 = popus1 & "-9" & Space(6)
                 Else
                     popus1 = popus1 & tabela.Rows(indiv).Cells(7 + 2 * d).Value
                     popus1 = popus1 & Space(8 - tabela.Rows(indiv).Cells(7 + 2 * d).Value.ToString.Length)
                 End If
-                If tabela.Rows(indiv).Cells(8 + 2 * d).Value.ToString = "0" Then
+                If tabela.Rows(indiv).Cells(8 + 2 * d).Value.ToString = "0" Or tabela.Rows(indiv).Cells(8 + 2 * d).Value.ToString = "" Then
                     popus2 = popus2 & "-9" & Space(6)
                 Else
                     popus2 = popus2 & tabela.Rows(indiv).Cells(8 + 2 * d).Value
@@ -474,9 +477,9 @@ Public Class Form1
             evidence = 0
             For d = 0 To nlokusov - 1
 
-                ' A zero in either allele marks the whole locus as missing, written as " 0000"
-                ' with no rank query.
-                If tabela.Rows(indiv).Cells(7 + 2 * d).Value = 0 Or tabela.Rows(indiv).Cells(8 + 2 * d).Value = 0 Then
+                ' An empty or zero allele marks the whole locus as missing, written as " 0000"
+                ' with no rank query. OrElse keeps an empty (DBNull) cell from being compared with 0.
+                If IsDBNull(tabela.Rows(indiv).Cells(7 + 2 * d).Value) OrElse IsDBNull(tabela.Rows(indiv).Cells(8 + 2 * d).Value) OrElse tabela.Rows(indiv).Cells(7 + 2 * d).Value = 0 OrElse tabela.Rows(indiv).Cells(8 + 2 * d).Value = 0 Then
                     popus = popus & " 0000"
                 Else
 
@@ -484,13 +487,13 @@ Public Class Form1
                     ' this locus, from either allele column, among rows matching the current
                     ' filter. UNION drops duplicates, so an allele shared by many trees counts
                     ' once. dodatek adds the filter to both halves of the UNION.
-                    pogoj = "SELECT lokus" & (d + 1).ToString & "_1 FROM PODATKI WHERE lokus" & (d + 1).ToString & "_1 < " & tabela.Rows(indiv).Cells(7 + 2 * d).Value & " and lokus" & (d + 1).ToString & "_1 > 0 " & dodatek & " UNION SELECT lokus" & (d + 1).ToString & "_2 FROM PODATKI WHERE lokus" & (d + 1).ToString & "_2 < " & tabela.Rows(indiv).Cells(7 + 2 * d).Value & " and lokus" & (d + 1).ToString & "_1 > 0" & dodatek
+                    pogoj = "SELECT lokus" & (d + 1).ToString & "_1 FROM PODATKI WHERE lokus" & (d + 1).ToString & "_1 < " & tabela.Rows(indiv).Cells(7 + 2 * d).Value & " and lokus" & (d + 1).ToString & "_1 > 0 " & dodatek & " UNION SELECT lokus" & (d + 1).ToString & "_2 FROM PODATKI WHERE lokus" & (d + 1).ToString & "_2 < " & tabela.Rows(indiv).Cells(7 + 2 * d).Value & " and lokus" & (d + 1).ToString & "_2 > 0" & dodatek
 
                     ' Adding 1 makes the smallest allele rank 1. Example: if locus 1 holds 150,
                     ' 152 and 156 in the filtered data, allele 156 has two distinct smaller values
                     ' and becomes 3.
                     nsample1 = funkcije.podatki(pogoj).Tables("TABELA").Rows.Count + 1
-                    pogoj = "SELECT lokus" & (d + 1).ToString & "_1 FROM PODATKI WHERE lokus" & (d + 1).ToString & "_1 < " & tabela.Rows(indiv).Cells(8 + 2 * d).Value & " and lokus" & (d + 1).ToString & "_2 > 0 " & dodatek & "UNION SELECT lokus" & (d + 1).ToString & "_2 FROM PODATKI WHERE lokus" & (d + 1).ToString & "_2 < " & tabela.Rows(indiv).Cells(8 + 2 * d).Value & " and lokus" & (d + 1).ToString & "_2 > 0" & dodatek
+                    pogoj = "SELECT lokus" & (d + 1).ToString & "_1 FROM PODATKI WHERE lokus" & (d + 1).ToString & "_1 < " & tabela.Rows(indiv).Cells(8 + 2 * d).Value & " and lokus" & (d + 1).ToString & "_1 > 0 " & dodatek & "UNION SELECT lokus" & (d + 1).ToString & "_2 FROM PODATKI WHERE lokus" & (d + 1).ToString & "_2 < " & tabela.Rows(indiv).Cells(8 + 2 * d).Value & " and lokus" & (d + 1).ToString & "_2 > 0" & dodatek
                     nsample2 = funkcije.podatki(pogoj).Tables("TABELA").Rows.Count + 1
 
                     ' Ranks are zero-padded to two digits and the two alleles are joined. Ranks 3
@@ -630,10 +633,10 @@ Public Class Form1
 
                         ' Same rank recoding as the Button5 export: distinct smaller values of
                         ' this locus within the filter, plus 1.
-                        pogoj = "SELECT lokus" & (d + 1).ToString & "_1 FROM PODATKI WHERE lokus" & (d + 1).ToString & "_1 < " & tabela.Rows(indiv).Cells(7 + 2 * d).Value & " and lokus" & (d + 1).ToString & "_1 > 0 " & dodatek & " UNION SELECT lokus" & (d + 1).ToString & "_2 FROM PODATKI WHERE lokus" & (d + 1).ToString & "_2 < " & tabela.Rows(indiv).Cells(7 + 2 * d).Value & " and lokus" & (d + 1).ToString & "_1 > 0" & dodatek
+                        pogoj = "SELECT lokus" & (d + 1).ToString & "_1 FROM PODATKI WHERE lokus" & (d + 1).ToString & "_1 < " & tabela.Rows(indiv).Cells(7 + 2 * d).Value & " and lokus" & (d + 1).ToString & "_1 > 0 " & dodatek & " UNION SELECT lokus" & (d + 1).ToString & "_2 FROM PODATKI WHERE lokus" & (d + 1).ToString & "_2 < " & tabela.Rows(indiv).Cells(7 + 2 * d).Value & " and lokus" & (d + 1).ToString & "_2 > 0" & dodatek
 
                         nsample1 = funkcije.podatki(pogoj).Tables("TABELA").Rows.Count + 1
-                        pogoj = "SELECT lokus" & (d + 1).ToString & "_1 FROM PODATKI WHERE lokus" & (d + 1).ToString & "_1 < " & tabela.Rows(indiv).Cells(8 + 2 * d).Value & " and lokus" & (d + 1).ToString & "_2 > 0 " & dodatek & " UNION SELECT lokus" & (d + 1).ToString & "_2 FROM PODATKI WHERE lokus" & (d + 1).ToString & "_2 < " & tabela.Rows(indiv).Cells(8 + 2 * d).Value & " and lokus" & (d + 1).ToString & "_2 > 0" & dodatek
+                        pogoj = "SELECT lokus" & (d + 1).ToString & "_1 FROM PODATKI WHERE lokus" & (d + 1).ToString & "_1 < " & tabela.Rows(indiv).Cells(8 + 2 * d).Value & " and lokus" & (d + 1).ToString & "_1 > 0 " & dodatek & " UNION SELECT lokus" & (d + 1).ToString & "_2 FROM PODATKI WHERE lokus" & (d + 1).ToString & "_2 < " & tabela.Rows(indiv).Cells(8 + 2 * d).Value & " and lokus" & (d + 1).ToString & "_2 > 0" & dodatek
 
                         nsample2 = funkcije.podatki(pogoj).Tables("TABELA").Rows.Count + 1
 
@@ -685,8 +688,8 @@ Public Class Form1
 
     ''' <summary>
     ''' Builds a profile section, then one sample block per run of equal population values, then a
-    ''' single group listing every sample name. Only loci 1 to 5 are exported. NbSamples is written
-    ''' as a fixed 12.
+    ''' single group listing every sample name. Only loci 1 to 5 are exported. NbSamples is the
+    ''' number of sample blocks, filled in once the loop has counted them in npop.
     ''' </summary>
     Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button7.Click
         Dim indiv As Integer
@@ -696,7 +699,7 @@ Public Class Form1
 
         izvoz.Text = "[Profile]" & ControlChars.NewLine
         izvoz.Text = izvoz.Text & "  Title = ""Arequin""" & ControlChars.NewLine
-        izvoz.Text = izvoz.Text & "  NbSamples = 12" & ControlChars.NewLine
+        izvoz.Text = izvoz.Text & "  NbSamples = " & ControlChars.NewLine
         izvoz.Text = izvoz.Text & "  GenotypicData = 1" & ControlChars.NewLine
         izvoz.Text = izvoz.Text & "  LocusSeparator = WHITESPACE" & ControlChars.NewLine
         izvoz.Text = izvoz.Text & "  GameticPhase = 0  # = unknown gametic phase" & ControlChars.NewLine
@@ -760,14 +763,14 @@ Public Class Form1
 
             For mmus = 0 To 4
 
-                If tabela.Rows(indiv).Cells(7 + 2 * mmus).Value.ToString = "0" Then
+                If tabela.Rows(indiv).Cells(7 + 2 * mmus).Value.ToString = "0" Or tabela.Rows(indiv).Cells(7 + 2 * mmus).Value.ToString = "" Then
                     seq1 = seq1 & "?" & Space(5)
                 Else
                     seq1 = seq1 & tabela.Rows(indiv).Cells(7 + 2 * mmus).Value
                     seq1 = seq1 & Space(6 - tabela.Rows(indiv).Cells(7 + 2 * mmus).Value.ToString.Length)
                 End If
 
-                If tabela.Rows(indiv).Cells(8 + 2 * mmus).Value.ToString = "0" Then
+                If tabela.Rows(indiv).Cells(8 + 2 * mmus).Value.ToString = "0" Or tabela.Rows(indiv).Cells(8 + 2 * mmus).Value.ToString = "" Then
                     popik = popik & "?" & Space(5)
                 Else
                     popik = popik & tabela.Rows(indiv).Cells(8 + 2 * mmus).Value
@@ -790,6 +793,8 @@ Public Class Form1
             spore = spore & "    SampleData = {" & ControlChars.NewLine
             izvoz.Text = izvoz.Text & spore & strukturics & "    }" & ControlChars.NewLine & ControlChars.NewLine
         End If
+        ' The header's NbSamples gets the number of sample blocks, known only now.
+        izvoz.Text = izvoz.Text.Insert(izvoz.Text.IndexOf("NbSamples = ") + 12, npop.ToString)
         izvoz.Text = izvoz.Text & "[[Structure]]" & ControlChars.NewLine
         izvoz.Text = izvoz.Text & "    StructureName = ""One Group""" & ControlChars.NewLine
         izvoz.Text = izvoz.Text & "    NbGroups = 1" & ControlChars.NewLine
@@ -893,11 +898,12 @@ Public Class Form1
         For i = 0 To list_kriteriji.Items.Count - 1
             pogoj = pogoj + list_kriteriji.Items(i)
         Next
-        ' When checked, only rows with neaktiven = False pass. The clause becomes the whole
+        ' When checked, only rows with neaktiven = False pass. The list's condition is put in
+        ' parentheses so that this applies to every "or" alternative; the clause becomes the whole
         ' condition if the list is empty.
         If CheckBox1.Checked Then
             If pogoj <> "" Then
-                pogoj = pogoj & " and neaktiven = False "
+                pogoj = "(" & pogoj & ") and neaktiven = False "
             Else
                 pogoj = " neaktiven = False "
             End If

@@ -169,7 +169,8 @@ Module funkcije
         Catch ex As Exception
             MsgBox(ukaz & " " & ex.Message)
         Finally
-            db_command.Connection.Close()
+            ' A successful read has already disposed the command, which leaves it no connection.
+            If db_command.Connection IsNot Nothing Then db_command.Connection.Close()
             db_command.Dispose()
         End Try
         Return pomoznaD

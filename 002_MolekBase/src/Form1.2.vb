@@ -153,16 +153,15 @@ Partial Public Class Form1
             For j = 0 To 24
 
 
-                ' A stored "0" means the allele is missing. "-9" plus 6 spaces keeps the 8-column
-                ' width. A DBNull cell converts to "" instead, so it is written as 8 blanks rather
-                ' than -9.
-                If tabela.Rows(i).Cells(zac_podatka_1 + (2 * j)).Value.ToString = "0" Then
+                ' A stored "0" or an empty (DBNull) cell means the allele is missing. "-9" plus 6
+                ' spaces keeps the 8-column width.
+                If tabela.Rows(i).Cells(zac_podatka_1 + (2 * j)).Value.ToString = "0" Or tabela.Rows(i).Cells(zac_podatka_1 + (2 * j)).Value.ToString = "" Then
                     vrstica = vrstica & "-9" & Space(6)
                 Else
                     vrstica = vrstica & tabela.Rows(i).Cells(zac_podatka_1 + (2 * j)).Value & Space(8 - tabela.Rows(i).Cells(zac_podatka_1 + (2 * j)).Value.ToString.Length)
                 End If
 
-                If tabela.Rows(i).Cells(zac_podatka_2 + (2 * j)).Value.ToString = "0" Then
+                If tabela.Rows(i).Cells(zac_podatka_2 + (2 * j)).Value.ToString = "0" Or tabela.Rows(i).Cells(zac_podatka_2 + (2 * j)).Value.ToString = "" Then
                     vrstica = vrstica & "-9" & Space(6)
                 Else
                     vrstica = vrstica & tabela.Rows(i).Cells(zac_podatka_2 + (2 * j)).Value & Space(8 - tabela.Rows(i).Cells(zac_podatka_2 + (2 * j)).Value.ToString.Length)

@@ -200,8 +200,10 @@ Partial Public Class Form1
             tekst_temp1 = tekst_temp1 & vbTab & polje & vbTab
 
             polje = funkcije.izvedi_ukazS("SELECT UTM_Axis_x FROM POPULATION WHERE  Population_Code = '" & varen_niz(tabela.Rows(i).Cells(1).Value) & "'")
+            polje = polje.Replace(",", ".")
 
-            ' InStr is 1-based, so Substring(0, pos - 1) keeps only the digits before the point:
+            ' A decimal comma becomes a point first, as for Y below. InStr is 1-based, so
+            ' Substring(0, pos - 1) keeps only the digits before the point:
             ' "5123456.78" gives 5 in InStr's terms...
             st_polj_pop = InStr(polje, ".")
             If st_polj_pop = 0 Then
@@ -230,8 +232,9 @@ Partial Public Class Form1
             ' Locus j reads its alleles from columns zac_podatka_1 + 2j and zac_podatka_2 + 2j,
             ' e.g. j = 2 uses offsets 4 on both.
             For j As Integer = 0 To st_polj - 1
-                ' A first allele of "0" writes a single "0" and ignores the second allele.
-                If (tabela.Rows(i).Cells(zac_podatka_1 + (2 * j)).Value.ToString = "0") Then
+                ' A first allele of "0" or an empty one writes a single "0" and ignores the second
+                ' allele.
+                If (tabela.Rows(i).Cells(zac_podatka_1 + (2 * j)).Value.ToString = "0") Or (tabela.Rows(i).Cells(zac_podatka_1 + (2 * j)).Value.ToString = "") Then
                     tekst_temp1 = tekst_temp1 & vbTab & "0"
                 Else
                     ' The two alleles are joined with no separator, e.g. "12" and "15" give

@@ -152,16 +152,15 @@ Partial Public Class Form1
             For j = 0 To kat - 1
                 ' The alleles of locus j sit two columns apart, starting at zac_podatka_1 and
                 ' zac_podatka_2. For example, with zac_podatka_1 = 5, locus j = 2 reads column 9.
-                ' An empty cell fails on ToString.
-                If tabela.Rows(i).Cells(zac_podatka_1 + (2 * j)).Value.ToString = "0" Then
-                    ' A zero allele is written as -9 and padded to the same eight-character field.
+                If tabela.Rows(i).Cells(zac_podatka_1 + (2 * j)).Value.ToString = "0" Or tabela.Rows(i).Cells(zac_podatka_1 + (2 * j)).Value.ToString = "" Then
+                    ' A zero or empty allele is written as -9 and padded to the same eight-character field.
                     A1 = A1 & "-9" & Space(6)
                 Else
                     ' Each value fills an eight-character field. A value longer than eight
                     ' characters makes Space get a negative count and throw.
                     A1 = A1 & tabela.Rows(i).Cells(zac_podatka_1 + (2 * j)).Value & Space(8 - tabela.Rows(i).Cells(zac_podatka_1 + (2 * j)).Value.ToString.Length)
                 End If
-                If tabela.Rows(i).Cells(zac_podatka_2 + (2 * j)).Value.ToString = "0" Then
+                If tabela.Rows(i).Cells(zac_podatka_2 + (2 * j)).Value.ToString = "0" Or tabela.Rows(i).Cells(zac_podatka_2 + (2 * j)).Value.ToString = "" Then
                     A2 = A2 & "-9" & Space(6)
                 Else
                     A2 = A2 & tabela.Rows(i).Cells(zac_podatka_2 + (2 * j)).Value & Space(8 - tabela.Rows(i).Cells(zac_podatka_2 + (2 * j)).Value.ToString.Length)

@@ -195,9 +195,9 @@ Partial Public Class Form1
             stevec = 0
             'genotipi
             For stevec = 0 To stevec_lokus - 1
-                ' If either allele is 0, the whole locus is written as 0000, Genepop's missing
-                ' genotype.
-                If tabela.Rows(c).Cells(zac_podatka_1 + 2 * stevec).Value = 0 Or tabela.Rows(c).Cells(zac_podatka_2 + 2 * stevec).Value = 0 Then
+                ' If either allele is empty or 0, the whole locus is written as 0000, Genepop's
+                ' missing genotype. OrElse keeps an empty (DBNull) cell from being compared with 0.
+                If IsDBNull(tabela.Rows(c).Cells(zac_podatka_1 + 2 * stevec).Value) OrElse IsDBNull(tabela.Rows(c).Cells(zac_podatka_2 + 2 * stevec).Value) OrElse tabela.Rows(c).Cells(zac_podatka_1 + 2 * stevec).Value = 0 OrElse tabela.Rows(c).Cells(zac_podatka_2 + 2 * stevec).Value = 0 Then
                     dup = dup & " 0000"
                 Else
 
@@ -205,9 +205,9 @@ Partial Public Class Form1
                     ' this locus, across both allele columns and limited by the filter, plus one.
                     ' UNION drops repeated sizes. For example, if the filtered sizes are 150, 154
                     ' and 160, allele 154 has one size below it and is coded 02.
-                    tekst1 = "SELECT locus" & (stevec + 1).ToString & "_1 FROM Molecular_Data WHERE locus" & (stevec + 1).ToString & "_1 < " & sql_stevilo(tabela.Rows(c).Cells(zac_podatka_1 + 2 * stevec).Value) & " and locus" & (stevec + 1).ToString & "_1 > 0 " & tekst3 & " UNION SELECT locus" & (stevec + 1).ToString & "_2 FROM Molecular_Data WHERE locus" & (stevec + 1).ToString & "_2 < " & sql_stevilo(tabela.Rows(c).Cells(zac_podatka_1 + 2 * stevec).Value) & " and locus" & (stevec + 1).ToString & "_1 > 0" & tekst3
+                    tekst1 = "SELECT locus" & (stevec + 1).ToString & "_1 FROM Molecular_Data WHERE locus" & (stevec + 1).ToString & "_1 < " & sql_stevilo(tabela.Rows(c).Cells(zac_podatka_1 + 2 * stevec).Value) & " and locus" & (stevec + 1).ToString & "_1 > 0 " & tekst3 & " UNION SELECT locus" & (stevec + 1).ToString & "_2 FROM Molecular_Data WHERE locus" & (stevec + 1).ToString & "_2 < " & sql_stevilo(tabela.Rows(c).Cells(zac_podatka_1 + 2 * stevec).Value) & " and locus" & (stevec + 1).ToString & "_2 > 0" & tekst3
                     kolikokrat1 = funkcije.podatki(tekst1).Tables("TABELA").Rows.Count + 1
-                    tekst = "SELECT locus" & (stevec + 1).ToString & "_1 FROM Molecular_Data WHERE locus" & (stevec + 1).ToString & "_1 < " & sql_stevilo(tabela.Rows(c).Cells(zac_podatka_2 + 2 * stevec).Value) & " and locus" & (stevec + 1).ToString & "_2 > 0 " & tekst3 & "UNION SELECT locus" & (stevec + 1).ToString & "_2 FROM Molecular_Data WHERE locus" & (stevec + 1).ToString & "_2 < " & sql_stevilo(tabela.Rows(c).Cells(zac_podatka_2 + 2 * stevec).Value) & " and locus" & (stevec + 1).ToString & "_2 > 0" & tekst3
+                    tekst = "SELECT locus" & (stevec + 1).ToString & "_1 FROM Molecular_Data WHERE locus" & (stevec + 1).ToString & "_1 < " & sql_stevilo(tabela.Rows(c).Cells(zac_podatka_2 + 2 * stevec).Value) & " and locus" & (stevec + 1).ToString & "_1 > 0 " & tekst3 & "UNION SELECT locus" & (stevec + 1).ToString & "_2 FROM Molecular_Data WHERE locus" & (stevec + 1).ToString & "_2 < " & sql_stevilo(tabela.Rows(c).Cells(zac_podatka_2 + 2 * stevec).Value) & " and locus" & (stevec + 1).ToString & "_2 > 0" & tekst3
                     kolikokrat2 = funkcije.podatki(tekst).Tables("TABELA").Rows.Count + 1
                     dup1 = kolikokrat1.ToString
                     ' Single-digit ranks get a leading zero so that each allele takes two digits.

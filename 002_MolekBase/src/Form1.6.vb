@@ -194,9 +194,9 @@ Partial Public Class Form1
                     lokus &= " 0   "
                 Else
 
-                    popolna_poizvedba = "SELECT locus" & (j + 1).ToString & "_1 FROM Molecular_Data WHERE locus" & (j + 1).ToString & "_1 < " & tabela.Rows(i).Cells(zac_podatka_1 + 2 * j).Value & " and locus" & (j + 1).ToString & "_1 > 0 " & pogoj & " UNION SELECT locus" & (j + 1).ToString & "_2 FROM Molecular_Data WHERE locus" & (j + 1).ToString & "_2 < " & tabela.Rows(i).Cells(zac_podatka_1 + 2 * j).Value & " and locus" & (j + 1).ToString & "_1 > 0" & pogoj
+                    popolna_poizvedba = "SELECT locus" & (j + 1).ToString & "_1 FROM Molecular_Data WHERE locus" & (j + 1).ToString & "_1 < " & tabela.Rows(i).Cells(zac_podatka_1 + 2 * j).Value & " and locus" & (j + 1).ToString & "_1 > 0 " & pogoj & " UNION SELECT locus" & (j + 1).ToString & "_2 FROM Molecular_Data WHERE locus" & (j + 1).ToString & "_2 < " & tabela.Rows(i).Cells(zac_podatka_1 + 2 * j).Value & " and locus" & (j + 1).ToString & "_2 > 0" & pogoj
                     maks_1 = podatki(popolna_poizvedba).Tables("TABELA").Rows.Count + 1
-                    popolna_poizvedba = "SELECT locus" & (j + 1).ToString & "_1 FROM Molecular_Data WHERE locus" & (j + 1).ToString & "_1 < " & tabela.Rows(i).Cells(zac_podatka_2 + 2 * j).Value & " and locus" & (j + 1).ToString & "_2 > 0 " & pogoj & " UNION SELECT locus" & (j + 1).ToString & "_2 FROM Molecular_Data WHERE locus" & (j + 1).ToString & "_2 < " & tabela.Rows(i).Cells(zac_podatka_2 + 2 * j).Value & " and locus" & (j + 1).ToString & "_2 > 0" & pogoj
+                    popolna_poizvedba = "SELECT locus" & (j + 1).ToString & "_1 FROM Molecular_Data WHERE locus" & (j + 1).ToString & "_1 < " & tabela.Rows(i).Cells(zac_podatka_2 + 2 * j).Value & " and locus" & (j + 1).ToString & "_1 > 0 " & pogoj & " UNION SELECT locus" & (j + 1).ToString & "_2 FROM Molecular_Data WHERE locus" & (j + 1).ToString & "_2 < " & tabela.Rows(i).Cells(zac_podatka_2 + 2 * j).Value & " and locus" & (j + 1).ToString & "_2 > 0" & pogoj
                     maks_2 = podatki(popolna_poizvedba).Tables("TABELA").Rows.Count + 1
 
                     If maks_1 > mx1 Then mx1 = maks_1
@@ -219,7 +219,7 @@ Partial Public Class Form1
 
             m1 = pomoz1.ToString
         Else
-            pomoz1 = podatki("SELECT distinct Population_Code FROM Molecular_Data WHERE " & ustvari_pogoj() & " order by Population_Code asc, Sample_ID asc").Tables("TABELA").Rows.Count
+            pomoz1 = podatki("SELECT distinct Population_Code FROM Molecular_Data WHERE " & ustvari_pogoj() & " order by Population_Code asc").Tables("TABELA").Rows.Count
             m1 = pomoz1.ToString
 
         End If
@@ -254,7 +254,7 @@ Partial Public Class Form1
 
         izvoz.Text = "[Profile]" & ControlChars.CrLf
         izvoz.Text &= Space(2) & "Title = " & Chr(34) & "Arequin" & Chr(34) & "" & ControlChars.CrLf
-        izvoz.Text &= Space(2) & "NbSamples = 12" & ControlChars.CrLf
+        izvoz.Text &= Space(2) & "NbSamples = " & ControlChars.CrLf
         izvoz.Text &= Space(2) & "GenotypicData = 1" & ControlChars.CrLf
         izvoz.Text &= Space(2) & "LocusSeparator = WHITESPACE" & ControlChars.CrLf
         izvoz.Text &= Space(2) & "GameticPhase = 0  # = unknown gametic phase" & ControlChars.CrLf
@@ -294,13 +294,13 @@ Partial Public Class Form1
             podatki_2 = ""
 
             For j = 0 To 4
-                If tabela.Rows(i).Cells(zac_podatka_1 + 2 * j).Value.ToString = "0" Then
+                If tabela.Rows(i).Cells(zac_podatka_1 + 2 * j).Value.ToString = "0" Or tabela.Rows(i).Cells(zac_podatka_1 + 2 * j).Value.ToString = "" Then
                     vrstica += "?" & Space(5)
                 Else
                     vrstica += tabela.Rows(i).Cells(zac_podatka_1 + 2 * j).Value & Space(6 - tabela.Rows(i).Cells(zac_podatka_1 + 2 * j).Value.ToString.Length)
                 End If
 
-                If tabela.Rows(i).Cells(zac_podatka_2 + 2 * j).Value.ToString = "0" Then
+                If tabela.Rows(i).Cells(zac_podatka_2 + 2 * j).Value.ToString = "0" Or tabela.Rows(i).Cells(zac_podatka_2 + 2 * j).Value.ToString = "" Then
                     podatki_2 += "?" & Space(5)
                 Else
                     podatki_2 += tabela.Rows(i).Cells(zac_podatka_2 + 2 * j).Value & Space(6 - tabela.Rows(i).Cells(zac_podatka_2 + 2 * j).Value.ToString.Length)
@@ -319,6 +319,8 @@ Partial Public Class Form1
             izvoz.Text &= podatki_1 & vsi_podatki & Space(4) & "}" & vbCr & vbLf & vbCr & vbLf
         End If
 
+        ' The header's NbSamples gets the number of sample blocks, known only now.
+        izvoz.Text = izvoz.Text.Insert(izvoz.Text.IndexOf("NbSamples = ") + 12, stevec_populacij.ToString)
         izvoz.Text &= "[[Structure]]" & ControlChars.CrLf
         izvoz.Text &= Space(4) & "StructureName = " & Chr(34) & "One Group" & Chr(34) & "" & ControlChars.CrLf
         izvoz.Text &= Space(4) & "NbGroups = 1" & ControlChars.CrLf

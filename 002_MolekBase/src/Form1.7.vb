@@ -49,9 +49,9 @@ Partial Public Class Form1
       If (CheckBox1.Checked = True) Then
          If (Not (pogoj = "")) Then
             ' The active-sample filter is joined with " and " only when there is already a
-            ' condition. Otherwise it forms the whole condition, so the result never starts with
-            ' "and".
-            pogoj = pogoj & " and Inactivate_Sample = False "
+            ' condition, which is put in parentheses so that it holds for every "or" alternative.
+            ' Otherwise it forms the whole condition, so the result never starts with "and".
+            pogoj = "(" & pogoj & ") and Inactivate_Sample = False "
          Else
             pogoj = " Inactivate_Sample = False "
          End If

@@ -142,7 +142,8 @@ Module funkcije
         Catch ex As Exception
             MsgBox(ukaz & " " & ex.Message)
         Finally
-            commmand.Connection.Close()
+            ' A successful read has already disposed the command, which leaves it no connection.
+            If commmand.Connection IsNot Nothing Then commmand.Connection.Close()
             commmand.Dispose()
 
         End Try

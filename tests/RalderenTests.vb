@@ -116,11 +116,12 @@ Public Class RalderenTests
         Assert.Equal("", Besedilo("izvoz"))
     End Sub
 
-    ' O puts the whole text in place of the (empty) selection, so the text stands twice.
+    ' O selects the whole text and leaves it as it is.
     <Fact>
-    Public Sub O_vstavi_besedilo_na_izbor()
+    Public Sub O_oznaci_vse_besedilo()
         Klikni("Button1", "Button7", "Button9")
-        Assert.Equal(Pricakovano("ralderen_arlequin") & Pricakovano("ralderen_arlequin"), Besedilo("izvoz"))
+        Assert.Equal(Pricakovano("ralderen_arlequin"), DirectCast(Kontrola("izvoz"), TextBox).SelectedText)
+        Assert.Equal(Pricakovano("ralderen_arlequin"), Besedilo("izvoz"))
     End Sub
 
     <Fact>

@@ -814,7 +814,8 @@ Public Class Form1
     End Sub
 
     Private Sub Button9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button9.Click
-        izvoz.SelectedText = izvoz.Text
+        izvoz.Focus()
+        izvoz.Select(0, izvoz.Text.Length)
     End Sub
 
     Private Sub Button10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button10.Click

@@ -27,8 +27,8 @@ Module funkcije
             ' Each group is a YesNo column on SIF_CLANI plus a row in SIF_SKUPIN with the same
             ' name.
             ukaz = "ALTER TABLE SIF_CLANI ADD " & ime_v_oklepajih(polje) & " YesNo"
-            ' With tih = 0, database errors are not shown and do not stop the next step. The Catch
-            ' here only sees the rejected-name exception.
+            ' With tih = 0, a database error is passed on to the Catch here, so a failed ALTER stops
+            ' the INSERT.
             izvedi_ukaz(ukaz, 0)
 
             ukaz = "INSERT INTO SIF_SKUPIN (naziv, kategorija) VALUES ('" & Replace(polje, "'", "''") & "', " & kategorija & ")"
@@ -90,9 +90,11 @@ Module funkcije
             cmd.CommandText = ukaz
             cmd.ExecuteNonQuery()
         Catch ex As Exception
-            ' Only tih = 1 shows the error. Any other value swallows it.
+            ' Only tih = 1 shows the error. Any other value passes it on to the caller.
             If tih = 1 Then
                 MsgBox(ex.Message & ukaz)
+            Else
+                Throw
             End If
         Finally
             cn.Close()

@@ -103,31 +103,30 @@ Public Class Form1
         ' Locus names are looked up only for the species in column 3 of row 0. All exported rows
         ' are assumed to share that species and its locus set.
         ukaz = funkcije.izvedi_ukazS("SELECT naziv_lokus1 FROM LOKUS WHERE  ID_drevesne_vrste = '" & niz_sql(tabela.Rows(0).Cells(3).Value) & "'")
-        ' Each name is padded to 16, the width of its two 8-wide allele columns. Space raises an
-        ' error for a negative count, so any name or value longer than its field width stops the
-        ' export.
-        izvoz.Text = izvoz.Text & ukaz & Space(16 - ukaz.Length)
+        ' Each name is padded to 16, the width of its two 8-wide allele columns; a longer name gets
+        ' one space after it.
+        izvoz.Text = izvoz.Text & ukaz & Space(Math.Max(1, 16 - ukaz.Length))
         ukaz = funkcije.izvedi_ukazS("SELECT naziv_lokus2 FROM LOKUS WHERE  ID_drevesne_vrste = '" & niz_sql(tabela.Rows(0).Cells(3).Value) & "'")
-        izvoz.Text = izvoz.Text & ukaz & Space(16 - ukaz.Length)
+        izvoz.Text = izvoz.Text & ukaz & Space(Math.Max(1, 16 - ukaz.Length))
         ukaz = funkcije.izvedi_ukazS("SELECT naziv_lokus3 FROM LOKUS WHERE  ID_drevesne_vrste = '" & niz_sql(tabela.Rows(0).Cells(3).Value) & "'")
-        izvoz.Text = izvoz.Text & ukaz & Space(16 - ukaz.Length)
+        izvoz.Text = izvoz.Text & ukaz & Space(Math.Max(1, 16 - ukaz.Length))
         ukaz = funkcije.izvedi_ukazS("SELECT naziv_lokus4 FROM LOKUS WHERE  ID_drevesne_vrste = '" & niz_sql(tabela.Rows(0).Cells(3).Value) & "'")
-        izvoz.Text = izvoz.Text & ukaz & Space(16 - ukaz.Length)
+        izvoz.Text = izvoz.Text & ukaz & Space(Math.Max(1, 16 - ukaz.Length))
         ukaz = funkcije.izvedi_ukazS("SELECT naziv_lokus5 FROM LOKUS WHERE  ID_drevesne_vrste = '" & niz_sql(tabela.Rows(0).Cells(3).Value) & "'")
-        izvoz.Text = izvoz.Text & ukaz & Space(16 - ukaz.Length)
+        izvoz.Text = izvoz.Text & ukaz & Space(Math.Max(1, 16 - ukaz.Length))
 
         ukaz = funkcije.izvedi_ukazS("SELECT naziv_lokus6 FROM LOKUS WHERE  ID_drevesne_vrste = '" & niz_sql(tabela.Rows(0).Cells(3).Value) & "'")
-        izvoz.Text = izvoz.Text & ukaz & Space(16 - ukaz.Length)
+        izvoz.Text = izvoz.Text & ukaz & Space(Math.Max(1, 16 - ukaz.Length))
         ukaz = funkcije.izvedi_ukazS("SELECT naziv_lokus7 FROM LOKUS WHERE  ID_drevesne_vrste = '" & niz_sql(tabela.Rows(0).Cells(3).Value) & "'")
-        izvoz.Text = izvoz.Text & ukaz & Space(16 - ukaz.Length)
+        izvoz.Text = izvoz.Text & ukaz & Space(Math.Max(1, 16 - ukaz.Length))
         ukaz = funkcije.izvedi_ukazS("SELECT naziv_lokus8 FROM LOKUS WHERE  ID_drevesne_vrste = '" & niz_sql(tabela.Rows(0).Cells(3).Value) & "'")
-        izvoz.Text = izvoz.Text & ukaz & Space(16 - ukaz.Length)
+        izvoz.Text = izvoz.Text & ukaz & Space(Math.Max(1, 16 - ukaz.Length))
         ukaz = funkcije.izvedi_ukazS("SELECT naziv_lokus9 FROM LOKUS WHERE  ID_drevesne_vrste = '" & niz_sql(tabela.Rows(0).Cells(3).Value) & "'")
-        izvoz.Text = izvoz.Text & ukaz & Space(16 - ukaz.Length)
+        izvoz.Text = izvoz.Text & ukaz & Space(Math.Max(1, 16 - ukaz.Length))
         ukaz = funkcije.izvedi_ukazS("SELECT naziv_lokus10 FROM LOKUS WHERE  ID_drevesne_vrste = '" & niz_sql(tabela.Rows(0).Cells(3).Value) & "'")
-        izvoz.Text = izvoz.Text & ukaz & Space(16 - ukaz.Length)
+        izvoz.Text = izvoz.Text & ukaz & Space(Math.Max(1, 16 - ukaz.Length))
         ukaz = funkcije.izvedi_ukazS("SELECT naziv_lokus11 FROM LOKUS WHERE  ID_drevesne_vrste = '" & niz_sql(tabela.Rows(0).Cells(3).Value) & "'")
-        izvoz.Text = izvoz.Text & ukaz & Space(16 - ukaz.Length)
+        izvoz.Text = izvoz.Text & ukaz & Space(Math.Max(1, 16 - ukaz.Length))
 
 
         izvoz.Text = izvoz.Text & ControlChars.NewLine
@@ -139,7 +138,7 @@ Public Class Form1
 
 
             popus = popus & tabela.Rows(i).Cells(0).Value
-            popus = popus & Space(16 - tabela.Rows(i).Cells(0).Value.ToString.Length)
+            popus = popus & Space(Math.Max(1, 16 - tabela.Rows(i).Cells(0).Value.ToString.Length))
 
             ' The population column is written as st_pop from POPULACIJA, looked up for each row,
             ' not as the value in the grid.
@@ -204,59 +203,59 @@ Public Class Form1
         noParam = 0
         row = funkcije.izvedi_ukazS("SELECT naziv_lokus1 FROM LOKUS WHERE  ID_drevesne_vrste = '" & niz_sql(tabela.Rows(0).Cells(3).Value) & "'")
         If row <> "" Then
-            izvoz.Text = izvoz.Text & row & Space(8 - row.Length)
+            izvoz.Text = izvoz.Text & row & Space(Math.Max(1, 8 - row.Length))
             ' noParam ends as the number of the last non-empty locus name, checked in order 1 to
             ' 11, and is written into the header.
             noParam = 1
         End If
         row = funkcije.izvedi_ukazS("SELECT naziv_lokus2 FROM LOKUS WHERE  ID_drevesne_vrste = '" & niz_sql(tabela.Rows(0).Cells(3).Value) & "'")
         If row <> "" Then
-            izvoz.Text = izvoz.Text & row & Space(8 - row.Length)
+            izvoz.Text = izvoz.Text & row & Space(Math.Max(1, 8 - row.Length))
             noParam = 2
         End If
         row = funkcije.izvedi_ukazS("SELECT naziv_lokus3 FROM LOKUS WHERE  ID_drevesne_vrste = '" & niz_sql(tabela.Rows(0).Cells(3).Value) & "'")
         If row <> "" Then
-            izvoz.Text = izvoz.Text & row & Space(8 - row.Length)
+            izvoz.Text = izvoz.Text & row & Space(Math.Max(1, 8 - row.Length))
             noParam = 3
         End If
         row = funkcije.izvedi_ukazS("SELECT naziv_lokus4 FROM LOKUS WHERE  ID_drevesne_vrste = '" & niz_sql(tabela.Rows(0).Cells(3).Value) & "'")
         If row <> "" Then
-            izvoz.Text = izvoz.Text & row & Space(8 - row.Length)
+            izvoz.Text = izvoz.Text & row & Space(Math.Max(1, 8 - row.Length))
             noParam = 4
         End If
         row = funkcije.izvedi_ukazS("SELECT naziv_lokus5 FROM LOKUS WHERE  ID_drevesne_vrste = '" & niz_sql(tabela.Rows(0).Cells(3).Value) & "'")
         If row <> "" Then
-            izvoz.Text = izvoz.Text & row & Space(8 - row.Length)
+            izvoz.Text = izvoz.Text & row & Space(Math.Max(1, 8 - row.Length))
             noParam = 5
         End If
         row = funkcije.izvedi_ukazS("SELECT naziv_lokus6 FROM LOKUS WHERE  ID_drevesne_vrste = '" & niz_sql(tabela.Rows(0).Cells(3).Value) & "'")
         If row <> "" Then
-            izvoz.Text = izvoz.Text & row & Space(8 - row.Length)
+            izvoz.Text = izvoz.Text & row & Space(Math.Max(1, 8 - row.Length))
             noParam = 6
         End If
         row = funkcije.izvedi_ukazS("SELECT naziv_lokus7 FROM LOKUS WHERE  ID_drevesne_vrste = '" & niz_sql(tabela.Rows(0).Cells(3).Value) & "'")
         If row <> "" Then
-            izvoz.Text = izvoz.Text & row & Space(8 - row.Length)
+            izvoz.Text = izvoz.Text & row & Space(Math.Max(1, 8 - row.Length))
             noParam = 7
         End If
         row = funkcije.izvedi_ukazS("SELECT naziv_lokus8 FROM LOKUS WHERE  ID_drevesne_vrste = '" & niz_sql(tabela.Rows(0).Cells(3).Value) & "'")
         If row <> "" Then
-            izvoz.Text = izvoz.Text & row & Space(8 - row.Length)
+            izvoz.Text = izvoz.Text & row & Space(Math.Max(1, 8 - row.Length))
             noParam = 8
         End If
         row = funkcije.izvedi_ukazS("SELECT naziv_lokus9 FROM LOKUS WHERE  ID_drevesne_vrste = '" & niz_sql(tabela.Rows(0).Cells(3).Value) & "'")
         If row <> "" Then
-            izvoz.Text = izvoz.Text & row & Space(8 - row.Length)
+            izvoz.Text = izvoz.Text & row & Space(Math.Max(1, 8 - row.Length))
             noParam = 9
         End If
         row = funkcije.izvedi_ukazS("SELECT naziv_lokus10 FROM LOKUS WHERE  ID_drevesne_vrste = '" & niz_sql(tabela.Rows(0).Cells(3).Value) & "'")
         If row <> "" Then
-            izvoz.Text = izvoz.Text & row & Space(8 - row.Length)
+            izvoz.Text = izvoz.Text & row & Space(Math.Max(1, 8 - row.Length))
             noParam = 10
         End If
         row = funkcije.izvedi_ukazS("SELECT naziv_lokus11 FROM LOKUS WHERE  ID_drevesne_vrste = '" & niz_sql(tabela.Rows(0).Cells(3).Value) & "'")
         If row <> "" Then
-            izvoz.Text = izvoz.Text & row & Space(8 - row.Length)
+            izvoz.Text = izvoz.Text & row & Space(Math.Max(1, 8 - row.Length))
             noParam = 11
         End If
         izvoz.Text = izvoz.Text & ControlChars.NewLine
@@ -278,7 +277,7 @@ Public Class Form1
 
 
             popus = popus & tabela.Rows(indiv).Cells(0).Value
-            popus = popus & Space(16 - tabela.Rows(indiv).Cells(0).Value.ToString.Length)
+            popus = popus & Space(Math.Max(1, 16 - tabela.Rows(indiv).Cells(0).Value.ToString.Length))
 
             row = tabela.Rows(indiv).Cells(1).Value.ToString
             popus = popus & row
@@ -754,9 +753,8 @@ Public Class Form1
             Else
                 evidence = evidence + 1
             End If
-            ' The individual id is padded to 11 after a 4-space indent, so ids longer than 11
-            ' characters make Space fail.
-            seq1 = "    " & tabela.Rows(indiv).Cells(0).Value & Space(11 - tabela.Rows(indiv).Cells(0).Value.ToString.Length)
+            ' The individual id is padded to 11 after a 4-space indent; a longer id gets one space.
+            seq1 = "    " & tabela.Rows(indiv).Cells(0).Value & Space(Math.Max(1, 11 - tabela.Rows(indiv).Cells(0).Value.ToString.Length))
             seq1 = seq1 & "1  "
             popik = ""
 
@@ -884,7 +882,7 @@ Public Class Form1
 
     Private Sub Button14_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button14.Click
         ' The year goes into the condition unquoted, as a number.
-        list_kriteriji.Items.Add(New String(CType(" leto_vzorcenja = " & list_leto.SelectedValue & " ", Char())))
+        list_kriteriji.Items.Add(New String(CType(" leto_vzorcenja = " & Val("" & list_leto.SelectedValue) & " ", Char())))
     End Sub
 
     ''' <summary>
@@ -949,57 +947,57 @@ Public Class Form1
         Dim m As Integer
         m = 0
         If nosenovo <> "" Then
-            ukaz = ukaz & nosenovo & Space(16 - nosenovo.Length)
+            ukaz = ukaz & nosenovo & Space(Math.Max(1, 16 - nosenovo.Length))
             m = 1
         End If
         nosenovo = funkcije.izvedi_ukazS("SELECT naziv_lokus2 FROM LOKUS WHERE  ID_drevesne_vrste = '" & niz_sql(tabela.Rows(0).Cells(3).Value) & "'")
         If nosenovo <> "" Then
-            ukaz = ukaz & nosenovo & Space(16 - nosenovo.Length)
+            ukaz = ukaz & nosenovo & Space(Math.Max(1, 16 - nosenovo.Length))
             m = 2
         End If
         nosenovo = funkcije.izvedi_ukazS("SELECT naziv_lokus3 FROM LOKUS WHERE  ID_drevesne_vrste = '" & niz_sql(tabela.Rows(0).Cells(3).Value) & "'")
         If nosenovo <> "" Then
-            ukaz = ukaz & nosenovo & Space(16 - nosenovo.Length)
+            ukaz = ukaz & nosenovo & Space(Math.Max(1, 16 - nosenovo.Length))
             m = 3
         End If
         nosenovo = funkcije.izvedi_ukazS("SELECT naziv_lokus4 FROM LOKUS WHERE  ID_drevesne_vrste = '" & niz_sql(tabela.Rows(0).Cells(3).Value) & "'")
         If nosenovo <> "" Then
-            ukaz = ukaz & nosenovo & Space(16 - nosenovo.Length)
+            ukaz = ukaz & nosenovo & Space(Math.Max(1, 16 - nosenovo.Length))
             m = 4
         End If
         nosenovo = funkcije.izvedi_ukazS("SELECT naziv_lokus5 FROM LOKUS WHERE  ID_drevesne_vrste = '" & niz_sql(tabela.Rows(0).Cells(3).Value) & "'")
         If nosenovo <> "" Then
-            ukaz = ukaz & nosenovo & Space(16 - nosenovo.Length)
+            ukaz = ukaz & nosenovo & Space(Math.Max(1, 16 - nosenovo.Length))
             m = 5
         End If
         nosenovo = funkcije.izvedi_ukazS("SELECT naziv_lokus6 FROM LOKUS WHERE  ID_drevesne_vrste = '" & niz_sql(tabela.Rows(0).Cells(3).Value) & "'")
         If nosenovo <> "" Then
-            ukaz = ukaz & nosenovo & Space(16 - nosenovo.Length)
+            ukaz = ukaz & nosenovo & Space(Math.Max(1, 16 - nosenovo.Length))
             m = 6
         End If
         nosenovo = funkcije.izvedi_ukazS("SELECT naziv_lokus7 FROM LOKUS WHERE  ID_drevesne_vrste = '" & niz_sql(tabela.Rows(0).Cells(3).Value) & "'")
         If nosenovo <> "" Then
-            ukaz = ukaz & nosenovo & Space(16 - nosenovo.Length)
+            ukaz = ukaz & nosenovo & Space(Math.Max(1, 16 - nosenovo.Length))
             m = 7
         End If
         nosenovo = funkcije.izvedi_ukazS("SELECT naziv_lokus8 FROM LOKUS WHERE  ID_drevesne_vrste = '" & niz_sql(tabela.Rows(0).Cells(3).Value) & "'")
         If nosenovo <> "" Then
-            ukaz = ukaz & nosenovo & Space(16 - nosenovo.Length)
+            ukaz = ukaz & nosenovo & Space(Math.Max(1, 16 - nosenovo.Length))
             m = 8
         End If
         nosenovo = funkcije.izvedi_ukazS("SELECT naziv_lokus9 FROM LOKUS WHERE  ID_drevesne_vrste = '" & niz_sql(tabela.Rows(0).Cells(3).Value) & "'")
         If nosenovo <> "" Then
-            ukaz = ukaz & nosenovo & Space(16 - nosenovo.Length)
+            ukaz = ukaz & nosenovo & Space(Math.Max(1, 16 - nosenovo.Length))
             m = 9
         End If
         nosenovo = funkcije.izvedi_ukazS("SELECT naziv_lokus10 FROM LOKUS WHERE  ID_drevesne_vrste = '" & niz_sql(tabela.Rows(0).Cells(3).Value) & "'")
         If nosenovo <> "" Then
-            ukaz = ukaz & nosenovo & Space(16 - nosenovo.Length)
+            ukaz = ukaz & nosenovo & Space(Math.Max(1, 16 - nosenovo.Length))
             m = 10
         End If
         nosenovo = funkcije.izvedi_ukazS("SELECT naziv_lokus11 FROM LOKUS WHERE  ID_drevesne_vrste = '" & niz_sql(tabela.Rows(0).Cells(3).Value) & "'")
         If nosenovo <> "" Then
-            ukaz = ukaz & nosenovo & Space(16 - nosenovo.Length)
+            ukaz = ukaz & nosenovo & Space(Math.Max(1, 16 - nosenovo.Length))
             m = 11
         End If
         izvoz.Text = ukaz & ControlChars.NewLine
@@ -1023,7 +1021,7 @@ Public Class Form1
 
             alternate = ""
             alternate = alternate & tabela.Rows(indiv).Cells(0).Value
-            alternate = alternate & Space(16 - tabela.Rows(indiv).Cells(0).Value.ToString.Length)
+            alternate = alternate & Space(Math.Max(1, 16 - tabela.Rows(indiv).Cells(0).Value.ToString.Length))
 
             For mmus = 0 To m - 1
                 ' A DBNull cell turns into "" through ToString, so an empty value is treated as

@@ -38,82 +38,82 @@ Partial Public Class Form1
 
         izvoz.Text = izvoz.Text + Space(24)
         ' Every locus name comes from the species in the first grid row, so all exported rows are
-        ' assumed to share that species. Space throws if a name is longer than 16 characters.
+        ' assumed to share that species. A name longer than 16 characters gets one space after it.
         pomS = izvedi_ukazS("SELECT Locus_Name1 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
 
-        izvoz.Text = izvoz.Text + pomS + Space(16 - pomS.Length)
+        izvoz.Text = izvoz.Text + pomS + Space(Math.Max(1, 16 - pomS.Length))
 
         pomS = izvedi_ukazS("SELECT Locus_Name2 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
-        izvoz.Text = izvoz.Text + pomS + Space(16 - pomS.Length)
+        izvoz.Text = izvoz.Text + pomS + Space(Math.Max(1, 16 - pomS.Length))
 
         pomS = izvedi_ukazS("SELECT Locus_Name3 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
-        izvoz.Text = izvoz.Text + pomS + Space(16 - pomS.Length)
+        izvoz.Text = izvoz.Text + pomS + Space(Math.Max(1, 16 - pomS.Length))
 
         pomS = izvedi_ukazS("SELECT Locus_Name4 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
-        izvoz.Text = izvoz.Text + pomS + Space(16 - pomS.Length)
+        izvoz.Text = izvoz.Text + pomS + Space(Math.Max(1, 16 - pomS.Length))
 
         pomS = izvedi_ukazS("SELECT Locus_Name5 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
-        izvoz.Text = izvoz.Text + pomS + Space(16 - pomS.Length)
+        izvoz.Text = izvoz.Text + pomS + Space(Math.Max(1, 16 - pomS.Length))
 
         pomS = izvedi_ukazS("SELECT Locus_Name6 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
-        izvoz.Text = izvoz.Text + pomS + Space(16 - pomS.Length)
+        izvoz.Text = izvoz.Text + pomS + Space(Math.Max(1, 16 - pomS.Length))
 
         pomS = izvedi_ukazS("SELECT Locus_Name7 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
-        izvoz.Text = izvoz.Text + pomS + Space(16 - pomS.Length)
+        izvoz.Text = izvoz.Text + pomS + Space(Math.Max(1, 16 - pomS.Length))
 
         pomS = izvedi_ukazS("SELECT Locus_Name8 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
-        izvoz.Text = izvoz.Text + pomS + Space(16 - pomS.Length)
+        izvoz.Text = izvoz.Text + pomS + Space(Math.Max(1, 16 - pomS.Length))
 
         pomS = izvedi_ukazS("SELECT Locus_Name9 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
-        izvoz.Text = izvoz.Text + pomS + Space(16 - pomS.Length)
+        izvoz.Text = izvoz.Text + pomS + Space(Math.Max(1, 16 - pomS.Length))
 
         pomS = izvedi_ukazS("SELECT Locus_Name10 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
-        izvoz.Text = izvoz.Text + pomS + Space(16 - pomS.Length)
+        izvoz.Text = izvoz.Text + pomS + Space(Math.Max(1, 16 - pomS.Length))
 
         pomS = izvedi_ukazS("SELECT Locus_Name11 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
-        izvoz.Text = izvoz.Text + pomS + Space(16 - pomS.Length)
+        izvoz.Text = izvoz.Text + pomS + Space(Math.Max(1, 16 - pomS.Length))
 
         pomS = izvedi_ukazS("SELECT Locus_Name12 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
-        izvoz.Text = izvoz.Text + pomS + Space(16 - pomS.Length)
+        izvoz.Text = izvoz.Text + pomS + Space(Math.Max(1, 16 - pomS.Length))
 
         pomS = izvedi_ukazS("SELECT Locus_Name13 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
-        izvoz.Text = izvoz.Text + pomS + Space(16 - pomS.Length)
+        izvoz.Text = izvoz.Text + pomS + Space(Math.Max(1, 16 - pomS.Length))
 
         pomS = izvedi_ukazS("SELECT Locus_Name14 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
-        izvoz.Text = izvoz.Text + pomS + Space(16 - pomS.Length)
+        izvoz.Text = izvoz.Text + pomS + Space(Math.Max(1, 16 - pomS.Length))
 
         pomS = izvedi_ukazS("SELECT Locus_Name15 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
-        izvoz.Text = izvoz.Text + pomS + Space(16 - pomS.Length)
+        izvoz.Text = izvoz.Text + pomS + Space(Math.Max(1, 16 - pomS.Length))
 
         pomS = izvedi_ukazS("SELECT Locus_Name16 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
-        izvoz.Text = izvoz.Text + pomS + Space(16 - pomS.Length)
+        izvoz.Text = izvoz.Text + pomS + Space(Math.Max(1, 16 - pomS.Length))
 
         pomS = izvedi_ukazS("SELECT Locus_Name17 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
-        izvoz.Text = izvoz.Text + pomS + Space(16 - pomS.Length)
+        izvoz.Text = izvoz.Text + pomS + Space(Math.Max(1, 16 - pomS.Length))
 
         pomS = izvedi_ukazS("SELECT Locus_Name18 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
-        izvoz.Text = izvoz.Text + pomS + Space(16 - pomS.Length)
+        izvoz.Text = izvoz.Text + pomS + Space(Math.Max(1, 16 - pomS.Length))
 
         pomS = izvedi_ukazS("SELECT Locus_Name19 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
-        izvoz.Text = izvoz.Text + pomS + Space(16 - pomS.Length)
+        izvoz.Text = izvoz.Text + pomS + Space(Math.Max(1, 16 - pomS.Length))
 
         pomS = izvedi_ukazS("SELECT Locus_Name20 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
-        izvoz.Text = izvoz.Text + pomS + Space(16 - pomS.Length)
+        izvoz.Text = izvoz.Text + pomS + Space(Math.Max(1, 16 - pomS.Length))
 
         pomS = izvedi_ukazS("SELECT Locus_Name21 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
-        izvoz.Text = izvoz.Text + pomS + Space(16 - pomS.Length)
+        izvoz.Text = izvoz.Text + pomS + Space(Math.Max(1, 16 - pomS.Length))
 
         pomS = izvedi_ukazS("SELECT Locus_Name22 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
-        izvoz.Text = izvoz.Text + pomS + Space(16 - pomS.Length)
+        izvoz.Text = izvoz.Text + pomS + Space(Math.Max(1, 16 - pomS.Length))
 
         pomS = izvedi_ukazS("SELECT Locus_Name23 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
-        izvoz.Text = izvoz.Text + pomS + Space(16 - pomS.Length)
+        izvoz.Text = izvoz.Text + pomS + Space(Math.Max(1, 16 - pomS.Length))
 
         pomS = izvedi_ukazS("SELECT Locus_Name24 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
-        izvoz.Text = izvoz.Text + pomS + Space(16 - pomS.Length)
+        izvoz.Text = izvoz.Text + pomS + Space(Math.Max(1, 16 - pomS.Length))
 
         pomS = izvedi_ukazS("SELECT Locus_Name25 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
-        izvoz.Text = izvoz.Text + pomS + Space(16 - pomS.Length)
+        izvoz.Text = izvoz.Text + pomS + Space(Math.Max(1, 16 - pomS.Length))
 
         izvoz.Text = izvoz.Text + vbNewLine
 
@@ -127,7 +127,7 @@ Partial Public Class Form1
             ' The 16-column name and the 8-column population number take 24 characters. This
             ' matches the 24 spaces that open the header, so each 16-wide locus name sits over its
             ' two 8-wide alleles.
-            vrstica = vrstica & tabela.Rows(i).Cells(0).Value & Space(16 - tabela.Rows(i).Cells(0).Value.ToString.Length)
+            vrstica = vrstica & tabela.Rows(i).Cells(0).Value & Space(Math.Max(1, 16 - tabela.Rows(i).Cells(0).Value.ToString.Length))
 
             pomS = izvedi_ukazS("SELECT Population_Number FROM Population WHERE  Population_Code = '" & varen_niz(tabela.Rows(i).Cells(1).Value) & "'")
 

@@ -289,7 +289,7 @@ Partial Public Class Form1
             End If
 
 
-            vrstica = Space(4) & tabela.Rows(i).Cells(0).Value & Space(11 - tabela.Rows(i).Cells(0).Value.ToString.Length)
+            vrstica = Space(4) & tabela.Rows(i).Cells(0).Value & Space(Math.Max(1, 11 - tabela.Rows(i).Cells(0).Value.ToString.Length))
             vrstica += "1  "
             podatki_2 = ""
 

@@ -34,8 +34,9 @@ Partial Public Class Form1
    End Sub
 
    Private Sub Button14_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button14.Click
-      ' The year is added without quotes or escaping, so it is compared as a number.
-      list_kriteriji.Items.Add(" sampling_year = " & list_leto.SelectedValue & " ")
+      ' The year is added as a number, without quotes. With no year chosen Val gives 0, which
+      ' matches no row, as an empty value does in the other filters.
+      list_kriteriji.Items.Add(" sampling_year = " & Val("" & list_leto.SelectedValue) & " ")
    End Sub
 
    Function ustvari_pogoj() As String
@@ -86,7 +87,7 @@ Partial Public Class Form1
 
       lenloci = 0
       ' The header starts with 16 blanks over the sample-code column. Each locus name is then
-      ' padded to 16, so "Ab12" becomes "Ab12" followed by 12 spaces.
+      ' padded to 16, so "Ab12" becomes "Ab12" followed by 12 spaces; a longer name gets one space.
       temparr = Strings.Space(16)
       ' The species in cell 3 of the first row alone picks the locus names, so every exported row
       ' gets that species' loci. The grid must hold at least one row.
@@ -95,7 +96,7 @@ Partial Public Class Form1
       test = funkcije.izvedi_ukazS("SELECT Locus_Name1 FROM Locus WHERE " & " Species = '" & vrstaSql & "'")
       ' -- izpusti nizke glave
       If Not (test = "") Then
-         temparr = temparr + test + Strings.Space(16 - test.Length())
+         temparr = temparr + test + Strings.Space(Math.Max(1, 16 - test.Length()))
          ' lenloci holds the number of the last non-empty name, not how many names were found. If
          ' a name between two filled ones is empty, it is left out of the header, but its allele
          ' columns up to lenloci are still written.
@@ -104,145 +105,145 @@ Partial Public Class Form1
       test = funkcije.izvedi_ukazS("SELECT Locus_Name2 FROM Locus WHERE " & " Species = '" & vrstaSql & "'")
       ' -- izpusti nizke glave
       If Not (test = "") Then
-         temparr = temparr + test + Strings.Space(16 - test.Length())
+         temparr = temparr + test + Strings.Space(Math.Max(1, 16 - test.Length()))
          lenloci = 2
       End If
       test = funkcije.izvedi_ukazS("SELECT Locus_Name3 FROM Locus WHERE " & " Species = '" & vrstaSql & "'")
       ' -- izpusti nizke glave
       If Not (test = "") Then
-         temparr = temparr + test + Strings.Space(16 - test.Length())
+         temparr = temparr + test + Strings.Space(Math.Max(1, 16 - test.Length()))
          lenloci = 3
       End If
       test = funkcije.izvedi_ukazS("SELECT Locus_Name4 FROM Locus WHERE " & " Species = '" & vrstaSql & "'")
       ' -- izpusti nizke glave
       If Not (test = "") Then
-         temparr = temparr + test + Strings.Space(16 - test.Length())
+         temparr = temparr + test + Strings.Space(Math.Max(1, 16 - test.Length()))
          lenloci = 4
       End If
       test = funkcije.izvedi_ukazS("SELECT Locus_Name5 FROM Locus WHERE " & " Species = '" & vrstaSql & "'")
       ' -- izpusti nizke glave
       If Not (test = "") Then
-         temparr = temparr + test + Strings.Space(16 - test.Length())
+         temparr = temparr + test + Strings.Space(Math.Max(1, 16 - test.Length()))
          lenloci = 5
       End If
       test = funkcije.izvedi_ukazS("SELECT Locus_Name6 FROM Locus WHERE " & " Species = '" & vrstaSql & "'")
       ' -- izpusti nizke glave
       If Not (test = "") Then
-         temparr = temparr + test + Strings.Space(16 - test.Length())
+         temparr = temparr + test + Strings.Space(Math.Max(1, 16 - test.Length()))
          lenloci = 6
       End If
       test = funkcije.izvedi_ukazS("SELECT Locus_Name7 FROM Locus WHERE " & " Species = '" & vrstaSql & "'")
       ' -- izpusti nizke glave
       If Not (test = "") Then
-         temparr = temparr + test + Strings.Space(16 - test.Length())
+         temparr = temparr + test + Strings.Space(Math.Max(1, 16 - test.Length()))
          lenloci = 7
       End If
       test = funkcije.izvedi_ukazS("SELECT Locus_Name8 FROM Locus WHERE " & " Species = '" & vrstaSql & "'")
       ' -- izpusti nizke glave
       If Not (test = "") Then
-         temparr = temparr + test + Strings.Space(16 - test.Length())
+         temparr = temparr + test + Strings.Space(Math.Max(1, 16 - test.Length()))
          lenloci = 8
       End If
       test = funkcije.izvedi_ukazS("SELECT Locus_Name9 FROM Locus WHERE " & " Species = '" & vrstaSql & "'")
       ' -- izpusti nizke glave
       If Not (test = "") Then
-         temparr = temparr + test + Strings.Space(16 - test.Length())
+         temparr = temparr + test + Strings.Space(Math.Max(1, 16 - test.Length()))
          lenloci = 9
       End If
       test = funkcije.izvedi_ukazS("SELECT Locus_Name10 FROM Locus WHERE " & " Species = '" & vrstaSql & "'")
       ' -- izpusti nizke glave
       If Not (test = "") Then
-         temparr = temparr + test + Strings.Space(16 - test.Length())
+         temparr = temparr + test + Strings.Space(Math.Max(1, 16 - test.Length()))
          lenloci = 10
       End If
       test = funkcije.izvedi_ukazS("SELECT Locus_Name11 FROM Locus WHERE " & " Species = '" & vrstaSql & "'")
       ' -- izpusti nizke glave
       If Not (test = "") Then
-         temparr = temparr + test + Strings.Space(16 - test.Length())
+         temparr = temparr + test + Strings.Space(Math.Max(1, 16 - test.Length()))
          lenloci = 11
       End If
       test = funkcije.izvedi_ukazS("SELECT Locus_Name12 FROM Locus WHERE " & " Species = '" & vrstaSql & "'")
       ' -- izpusti nizke glave
       If Not (test = "") Then
-         temparr = temparr + test + Strings.Space(16 - test.Length())
+         temparr = temparr + test + Strings.Space(Math.Max(1, 16 - test.Length()))
          lenloci = 12
       End If
       test = funkcije.izvedi_ukazS("SELECT Locus_Name13 FROM Locus WHERE " & " Species = '" & vrstaSql & "'")
       ' -- izpusti nizke glave
       If Not (test = "") Then
-         temparr = temparr + test + Strings.Space(16 - test.Length())
+         temparr = temparr + test + Strings.Space(Math.Max(1, 16 - test.Length()))
          lenloci = 13
       End If
       test = funkcije.izvedi_ukazS("SELECT Locus_Name14 FROM Locus WHERE " & " Species = '" & vrstaSql & "'")
       ' -- izpusti nizke glave
       If Not (test = "") Then
-         temparr = temparr + test + Strings.Space(16 - test.Length())
+         temparr = temparr + test + Strings.Space(Math.Max(1, 16 - test.Length()))
          lenloci = 14
       End If
       test = funkcije.izvedi_ukazS("SELECT Locus_Name15 FROM Locus WHERE " & " Species = '" & vrstaSql & "'")
       ' -- izpusti nizke glave
       If Not (test = "") Then
-         temparr = temparr + test + Strings.Space(16 - test.Length())
+         temparr = temparr + test + Strings.Space(Math.Max(1, 16 - test.Length()))
          lenloci = 15
       End If
       test = funkcije.izvedi_ukazS("SELECT Locus_Name16 FROM Locus WHERE " & " Species = '" & vrstaSql & "'")
       ' -- izpusti nizke glave
       If Not (test = "") Then
-         temparr = temparr + test + Strings.Space(16 - test.Length())
+         temparr = temparr + test + Strings.Space(Math.Max(1, 16 - test.Length()))
          lenloci = 16
       End If
       test = funkcije.izvedi_ukazS("SELECT Locus_Name17 FROM Locus WHERE " & " Species = '" & vrstaSql & "'")
       ' -- izpusti nizke glave
       If Not (test = "") Then
-         temparr = temparr + test + Strings.Space(16 - test.Length())
+         temparr = temparr + test + Strings.Space(Math.Max(1, 16 - test.Length()))
          lenloci = 17
       End If
       test = funkcije.izvedi_ukazS("SELECT Locus_Name18 FROM Locus WHERE " & " Species = '" & vrstaSql & "'")
       ' -- izpusti nizke glave
       If Not (test = "") Then
-         temparr = temparr + test + Strings.Space(16 - test.Length())
+         temparr = temparr + test + Strings.Space(Math.Max(1, 16 - test.Length()))
          lenloci = 18
       End If
       test = funkcije.izvedi_ukazS("SELECT Locus_Name19 FROM Locus WHERE " & " Species = '" & vrstaSql & "'")
       ' -- izpusti nizke glave
       If Not (test = "") Then
-         temparr = temparr + test + Strings.Space(16 - test.Length())
+         temparr = temparr + test + Strings.Space(Math.Max(1, 16 - test.Length()))
          lenloci = 19
       End If
       test = funkcije.izvedi_ukazS("SELECT Locus_Name20 FROM Locus WHERE " & " Species = '" & vrstaSql & "'")
       ' -- izpusti nizke glave
       If Not (test = "") Then
-         temparr = temparr + test + Strings.Space(16 - test.Length())
+         temparr = temparr + test + Strings.Space(Math.Max(1, 16 - test.Length()))
          lenloci = 20
       End If
       test = funkcije.izvedi_ukazS("SELECT Locus_Name21 FROM Locus WHERE " & " Species = '" & vrstaSql & "'")
       ' -- izpusti nizke glave
       If Not (test = "") Then
-         temparr = temparr + test + Strings.Space(16 - test.Length())
+         temparr = temparr + test + Strings.Space(Math.Max(1, 16 - test.Length()))
          lenloci = 21
       End If
       test = funkcije.izvedi_ukazS("SELECT Locus_Name22 FROM Locus WHERE " & " Species = '" & vrstaSql & "'")
       ' -- izpusti nizke glave
       If Not (test = "") Then
-         temparr = temparr + test + Strings.Space(16 - test.Length())
+         temparr = temparr + test + Strings.Space(Math.Max(1, 16 - test.Length()))
          lenloci = 22
       End If
       test = funkcije.izvedi_ukazS("SELECT Locus_Name23 FROM Locus WHERE " & " Species = '" & vrstaSql & "'")
       ' -- izpusti nizke glave
       If Not (test = "") Then
-         temparr = temparr + test + Strings.Space(16 - test.Length())
+         temparr = temparr + test + Strings.Space(Math.Max(1, 16 - test.Length()))
          lenloci = 23
       End If
       test = funkcije.izvedi_ukazS("SELECT Locus_Name24 FROM Locus WHERE " & " Species = '" & vrstaSql & "'")
       ' -- izpusti nizke glave
       If Not (test = "") Then
-         temparr = temparr + test + Strings.Space(16 - test.Length())
+         temparr = temparr + test + Strings.Space(Math.Max(1, 16 - test.Length()))
          lenloci = 24
       End If
       test = funkcije.izvedi_ukazS("SELECT Locus_Name25 FROM Locus WHERE " & " Species = '" & vrstaSql & "'")
       ' -- izpusti nizke glave
       If Not (test = "") Then
-         temparr = temparr + test + Strings.Space(16 - test.Length())
+         temparr = temparr + test + Strings.Space(Math.Max(1, 16 - test.Length()))
          lenloci = 25
       End If
 
@@ -266,10 +267,10 @@ Partial Public Class Form1
 
          End If
          ' The sample code is padded to 16 characters to match the blank first column of the locus
-         ' header line.
+         ' header line; a longer code gets one space.
          Uvoz1 = ""
          ' -- za genepop - sifra ne vrstice
-         Uvoz1 = Uvoz1 & tabela.Rows(x).Cells(0).Value & Strings.Space(16 - (tabela.Rows(x).Cells(0).Value.ToString()).Length())
+         Uvoz1 = Uvoz1 & tabela.Rows(x).Cells(0).Value & Strings.Space(Math.Max(1, 16 - (tabela.Rows(x).Cells(0).Value.ToString()).Length()))
          ' -- zac_podatka_1 in zac_podatka_2 sta začetka podatkov Allel1, Allel2
          For i = 0 To lenloci - 1 Step 1
             ' Alleles of locus i are read from cells zac_podatka_1 + 2*i and zac_podatka_2 + 2*i,

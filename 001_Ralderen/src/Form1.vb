@@ -827,23 +827,23 @@ Public Class Form1
     End Sub
 
     Private Sub Button22_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button22.Click
-        list_kriteriji.Items.Add(New String(" ( ".ToCharArray))
+        list_kriteriji.Items.Add(" ( ")
     End Sub
 
     Private Sub Button23_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button23.Click
-        list_kriteriji.Items.Add(New String(" ) ".ToCharArray))
+        list_kriteriji.Items.Add(" ) ")
 
 
     End Sub
 
     Private Sub Button24_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button24.Click
-        list_kriteriji.Items.Add(New String(" and ".ToCharArray))
+        list_kriteriji.Items.Add(" and ")
 
 
     End Sub
 
     Private Sub Button25_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button25.Click
-        list_kriteriji.Items.Add(New String(" or ".ToCharArray))
+        list_kriteriji.Items.Add(" or ")
 
 
     End Sub
@@ -868,21 +868,21 @@ Public Class Form1
     ''' </summary>
     Private Sub Button11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button11.Click
         'dodaj populacijo
-        list_kriteriji.Items.Add(New String(CType(" populacija ='" & Convert.ToString(list_populacija.SelectedValue).Replace("'", "''") & "' ", Char())))
+        list_kriteriji.Items.Add(" populacija ='" & Convert.ToString(list_populacija.SelectedValue).Replace("'", "''") & "' ")
     End Sub
 
     Private Sub Button12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button12.Click
-        list_kriteriji.Items.Add(New String(CType(" drzava ='" & Convert.ToString(list_drzava.SelectedValue).Replace("'", "''") & "' ", Char())))
+        list_kriteriji.Items.Add(" drzava ='" & Convert.ToString(list_drzava.SelectedValue).Replace("'", "''") & "' ")
 
     End Sub
 
     Private Sub Button13_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button13.Click
-        list_kriteriji.Items.Add(New String(CType(" drevesna_vrsta ='" & Convert.ToString(list_vrsta.SelectedValue).Replace("'", "''") & "' ", Char())))
+        list_kriteriji.Items.Add(" drevesna_vrsta ='" & Convert.ToString(list_vrsta.SelectedValue).Replace("'", "''") & "' ")
     End Sub
 
     Private Sub Button14_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button14.Click
         ' The year goes into the condition unquoted, as a number.
-        list_kriteriji.Items.Add(New String(CType(" leto_vzorcenja = " & Val("" & list_leto.SelectedValue) & " ", Char())))
+        list_kriteriji.Items.Add(" leto_vzorcenja = " & Val("" & list_leto.SelectedValue) & " ")
     End Sub
 
     ''' <summary>

@@ -64,14 +64,12 @@ Module funkcije
     ''' </summary>
     Public Function podatki(ByVal pogoj As String) As DataSet
         Try
-            Dim sql As String
             'izvlačenje podatkov iz tabele
             Dim ds_podatki As New DataSet
             Dim podatki_connection As OleDbConnection
             Dim podatki_adapter As OleDbDataAdapter
-            sql = pogoj
             podatki_connection = New OleDbConnection(connectionString)
-            podatki_adapter = New OleDbDataAdapter(sql, podatki_connection)
+            podatki_adapter = New OleDbDataAdapter(pogoj, podatki_connection)
             podatki_adapter.Fill(ds_podatki, "TABELA")
             podatki_connection.Close()
             Return ds_podatki

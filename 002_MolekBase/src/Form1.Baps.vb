@@ -7,7 +7,7 @@ Partial Public Class Form1
         izvoz2.Text = ""
         izvoz.Text = ""
         Dim i, j As Integer
-        Dim stev, kat, temp As Integer
+        Dim stev, kat As Integer
         Dim niz As String
         'koliko vpisov ima
         kat = 0
@@ -179,8 +179,7 @@ Partial Public Class Form1
                 stev = stev + 1
                 populacija = tabela.Rows(i).Cells(1).Value
             End If
-            temp = stev
-            niz = temp.ToString
+            niz = stev.ToString
             ' The population number ends both allele lines, so each sample gives two lines with
             ' the same number.
             A1 = A1 & niz & Space(8 - niz.Length)

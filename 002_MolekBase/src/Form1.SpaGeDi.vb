@@ -49,129 +49,129 @@ Partial Public Class Form1
 
         ' Locus names come from the species of the first grid row only, so the grid needs at least
         ' one row and every row is taken to share that species.
-        polje = funkcije.izvedi_ukazS("SELECT Locus_Name1 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
+        polje = funkcije.izvedi_ukazS("SELECT Locus_Name1 FROM Locus WHERE  Species = '" & sql_niz(tabela.Rows(0).Cells(3).Value) & "'")
         ' st_polj ends as the number of the last non-empty name, not a count of them; the names
         ' are expected without gaps, or the header gets fewer names than allele columns.
         If (polje <> "") Then
             izvoz.Text = izvoz.Text & polje & vbTab
             st_polj = 1
         End If
-        polje = funkcije.izvedi_ukazS("SELECT Locus_Name2 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
+        polje = funkcije.izvedi_ukazS("SELECT Locus_Name2 FROM Locus WHERE  Species = '" & sql_niz(tabela.Rows(0).Cells(3).Value) & "'")
         If (polje <> "") Then
             izvoz.Text = izvoz.Text & polje & vbTab
             st_polj = 2
         End If
-        polje = funkcije.izvedi_ukazS("SELECT Locus_Name3 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
+        polje = funkcije.izvedi_ukazS("SELECT Locus_Name3 FROM Locus WHERE  Species = '" & sql_niz(tabela.Rows(0).Cells(3).Value) & "'")
         If (polje <> "") Then
             izvoz.Text = izvoz.Text & polje & vbTab
             st_polj = 3
         End If
-        polje = funkcije.izvedi_ukazS("SELECT Locus_Name4 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
+        polje = funkcije.izvedi_ukazS("SELECT Locus_Name4 FROM Locus WHERE  Species = '" & sql_niz(tabela.Rows(0).Cells(3).Value) & "'")
         If (polje <> "") Then
             izvoz.Text = izvoz.Text & polje & vbTab
             st_polj = 4
         End If
-        polje = funkcije.izvedi_ukazS("SELECT Locus_Name5 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
+        polje = funkcije.izvedi_ukazS("SELECT Locus_Name5 FROM Locus WHERE  Species = '" & sql_niz(tabela.Rows(0).Cells(3).Value) & "'")
         If (polje <> "") Then
             izvoz.Text = izvoz.Text & polje & vbTab
             st_polj = 5
         End If
-        polje = funkcije.izvedi_ukazS("SELECT Locus_Name6 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
+        polje = funkcije.izvedi_ukazS("SELECT Locus_Name6 FROM Locus WHERE  Species = '" & sql_niz(tabela.Rows(0).Cells(3).Value) & "'")
         If (polje <> "") Then
             izvoz.Text = izvoz.Text & polje & vbTab
             st_polj = 6
         End If
-        polje = funkcije.izvedi_ukazS("SELECT Locus_Name7 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
+        polje = funkcije.izvedi_ukazS("SELECT Locus_Name7 FROM Locus WHERE  Species = '" & sql_niz(tabela.Rows(0).Cells(3).Value) & "'")
         If (polje <> "") Then
             izvoz.Text = izvoz.Text & polje & vbTab
             st_polj = 7
         End If
-        polje = funkcije.izvedi_ukazS("SELECT Locus_Name8 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
+        polje = funkcije.izvedi_ukazS("SELECT Locus_Name8 FROM Locus WHERE  Species = '" & sql_niz(tabela.Rows(0).Cells(3).Value) & "'")
         If (polje <> "") Then
             izvoz.Text = izvoz.Text & polje & vbTab
             st_polj = 8
         End If
-        polje = funkcije.izvedi_ukazS("SELECT Locus_Name9 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
+        polje = funkcije.izvedi_ukazS("SELECT Locus_Name9 FROM Locus WHERE  Species = '" & sql_niz(tabela.Rows(0).Cells(3).Value) & "'")
         If (polje <> "") Then
             izvoz.Text = izvoz.Text & polje & vbTab
             st_polj = 9
         End If
-        polje = funkcije.izvedi_ukazS("SELECT Locus_Name10 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
+        polje = funkcije.izvedi_ukazS("SELECT Locus_Name10 FROM Locus WHERE  Species = '" & sql_niz(tabela.Rows(0).Cells(3).Value) & "'")
         If (polje <> "") Then
             izvoz.Text = izvoz.Text & polje & vbTab
             st_polj = 10
         End If
-        polje = funkcije.izvedi_ukazS("SELECT Locus_Name11 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
+        polje = funkcije.izvedi_ukazS("SELECT Locus_Name11 FROM Locus WHERE  Species = '" & sql_niz(tabela.Rows(0).Cells(3).Value) & "'")
         If (polje <> "") Then
             izvoz.Text = izvoz.Text & polje & vbTab
             st_polj = 11
         End If
-        polje = funkcije.izvedi_ukazS("SELECT Locus_Name12 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
+        polje = funkcije.izvedi_ukazS("SELECT Locus_Name12 FROM Locus WHERE  Species = '" & sql_niz(tabela.Rows(0).Cells(3).Value) & "'")
         If (polje <> "") Then
             izvoz.Text = izvoz.Text & polje & vbTab
             st_polj = 12
         End If
-        polje = funkcije.izvedi_ukazS("SELECT Locus_Name13 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
+        polje = funkcije.izvedi_ukazS("SELECT Locus_Name13 FROM Locus WHERE  Species = '" & sql_niz(tabela.Rows(0).Cells(3).Value) & "'")
         If (polje <> "") Then
             izvoz.Text = izvoz.Text & polje & vbTab
             st_polj = 13
         End If
-        polje = funkcije.izvedi_ukazS("SELECT Locus_Name14 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
+        polje = funkcije.izvedi_ukazS("SELECT Locus_Name14 FROM Locus WHERE  Species = '" & sql_niz(tabela.Rows(0).Cells(3).Value) & "'")
         If (polje <> "") Then
             izvoz.Text = izvoz.Text & polje & vbTab
             st_polj = 14
         End If
-        polje = funkcije.izvedi_ukazS("SELECT Locus_Name15 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
+        polje = funkcije.izvedi_ukazS("SELECT Locus_Name15 FROM Locus WHERE  Species = '" & sql_niz(tabela.Rows(0).Cells(3).Value) & "'")
         If (polje <> "") Then
             izvoz.Text = izvoz.Text & polje & vbTab
             st_polj = 15
         End If
-        polje = funkcije.izvedi_ukazS("SELECT Locus_Name16 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
+        polje = funkcije.izvedi_ukazS("SELECT Locus_Name16 FROM Locus WHERE  Species = '" & sql_niz(tabela.Rows(0).Cells(3).Value) & "'")
         If (polje <> "") Then
             izvoz.Text = izvoz.Text & polje & vbTab
             st_polj = 16
         End If
-        polje = funkcije.izvedi_ukazS("SELECT Locus_Name17 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
+        polje = funkcije.izvedi_ukazS("SELECT Locus_Name17 FROM Locus WHERE  Species = '" & sql_niz(tabela.Rows(0).Cells(3).Value) & "'")
         If (polje <> "") Then
             izvoz.Text = izvoz.Text & polje & vbTab
             st_polj = 17
         End If
-        polje = funkcije.izvedi_ukazS("SELECT Locus_Name18 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
+        polje = funkcije.izvedi_ukazS("SELECT Locus_Name18 FROM Locus WHERE  Species = '" & sql_niz(tabela.Rows(0).Cells(3).Value) & "'")
         If (polje <> "") Then
             izvoz.Text = izvoz.Text & polje & vbTab
             st_polj = 18
         End If
-        polje = funkcije.izvedi_ukazS("SELECT Locus_Name19 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
+        polje = funkcije.izvedi_ukazS("SELECT Locus_Name19 FROM Locus WHERE  Species = '" & sql_niz(tabela.Rows(0).Cells(3).Value) & "'")
         If (polje <> "") Then
             izvoz.Text = izvoz.Text & polje & vbTab
             st_polj = 19
         End If
-        polje = funkcije.izvedi_ukazS("SELECT Locus_Name20 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
+        polje = funkcije.izvedi_ukazS("SELECT Locus_Name20 FROM Locus WHERE  Species = '" & sql_niz(tabela.Rows(0).Cells(3).Value) & "'")
         If (polje <> "") Then
             izvoz.Text = izvoz.Text & polje & vbTab
             st_polj = 20
         End If
-        polje = funkcije.izvedi_ukazS("SELECT Locus_Name21 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
+        polje = funkcije.izvedi_ukazS("SELECT Locus_Name21 FROM Locus WHERE  Species = '" & sql_niz(tabela.Rows(0).Cells(3).Value) & "'")
         If (polje <> "") Then
             izvoz.Text = izvoz.Text & polje & vbTab
             st_polj = 21
         End If
-        polje = funkcije.izvedi_ukazS("SELECT Locus_Name22 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
+        polje = funkcije.izvedi_ukazS("SELECT Locus_Name22 FROM Locus WHERE  Species = '" & sql_niz(tabela.Rows(0).Cells(3).Value) & "'")
         If (polje <> "") Then
             izvoz.Text = izvoz.Text & polje & vbTab
             st_polj = 22
         End If
-        polje = funkcije.izvedi_ukazS("SELECT Locus_Name23 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
+        polje = funkcije.izvedi_ukazS("SELECT Locus_Name23 FROM Locus WHERE  Species = '" & sql_niz(tabela.Rows(0).Cells(3).Value) & "'")
         If (polje <> "") Then
             izvoz.Text = izvoz.Text & polje & vbTab
             st_polj = 23
         End If
-        polje = funkcije.izvedi_ukazS("SELECT Locus_Name24 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
+        polje = funkcije.izvedi_ukazS("SELECT Locus_Name24 FROM Locus WHERE  Species = '" & sql_niz(tabela.Rows(0).Cells(3).Value) & "'")
         If (polje <> "") Then
             izvoz.Text = izvoz.Text & polje & vbTab
             st_polj = 24
         End If
-        polje = funkcije.izvedi_ukazS("SELECT Locus_Name25 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
+        polje = funkcije.izvedi_ukazS("SELECT Locus_Name25 FROM Locus WHERE  Species = '" & sql_niz(tabela.Rows(0).Cells(3).Value) & "'")
         If (polje <> "") Then
             izvoz.Text = izvoz.Text & polje & vbTab
             st_polj = 25
@@ -199,12 +199,12 @@ Partial Public Class Form1
 
             tekst_temp1 = tekst_temp1 & vbTab & polje & vbTab
 
-            polje = funkcije.izvedi_ukazS("SELECT UTM_Axis_x FROM POPULATION WHERE  Population_Code = '" & varen_niz(tabela.Rows(i).Cells(1).Value) & "'")
+            polje = funkcije.izvedi_ukazS("SELECT UTM_Axis_x FROM POPULATION WHERE  Population_Code = '" & sql_niz(tabela.Rows(i).Cells(1).Value) & "'")
             polje = polje.Replace(",", ".")
 
             ' A decimal comma becomes a point first, as for Y below. InStr is 1-based, so
-            ' Substring(0, pos - 1) keeps only the digits before the point:
-            ' "5123456.78" gives 5 in InStr's terms...
+            ' Substring(0, pos - 1) keeps only the digits before the point: "5123456.78" gives
+            ' "5123456".
             st_polj_pop = InStr(polje, ".")
             If st_polj_pop = 0 Then
                 tekst_temp1 = tekst_temp1 & polje & vbTab
@@ -214,7 +214,7 @@ Partial Public Class Form1
                 tekst_temp1 = tekst_temp1 & polje & vbTab
             End If
 
-            polje = funkcije.izvedi_ukazS("SELECT UTM_Axis_y FROM POPULATION WHERE  Population_Code = '" & varen_niz(tabela.Rows(i).Cells(1).Value) & "'")
+            polje = funkcije.izvedi_ukazS("SELECT UTM_Axis_y FROM POPULATION WHERE  Population_Code = '" & sql_niz(tabela.Rows(i).Cells(1).Value) & "'")
             ' A decimal comma becomes a point first, so "46,97" is truncated to "46" as well.
             polje = polje.Replace(",", ".")
 

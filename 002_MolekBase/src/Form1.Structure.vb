@@ -6,14 +6,6 @@ Partial Public Class Form1
 
     Private zac_podatka_2 As Integer
 
-    ''' <summary>
-    ''' Doubles each single quote so the value can sit inside a single-quoted SQL literal. A null
-    ''' value becomes an empty string here.
-    ''' </summary>
-    Private Function varen_niz(ByVal vrednost As Object) As String
-        Return Replace(Convert.ToString(vrednost), "'", "''")
-    End Function
-
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         Dim i As Integer
         Dim j As Integer
@@ -39,80 +31,80 @@ Partial Public Class Form1
         izvoz.Text = izvoz.Text + Space(24)
         ' Every locus name comes from the species in the first grid row, so all exported rows are
         ' assumed to share that species. A name longer than 16 characters gets one space after it.
-        pomS = izvedi_ukazS("SELECT Locus_Name1 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
+        pomS = izvedi_ukazS("SELECT Locus_Name1 FROM Locus WHERE  Species = '" & sql_niz(tabela.Rows(0).Cells(3).Value) & "'")
 
         izvoz.Text = izvoz.Text + pomS + Space(Math.Max(1, 16 - pomS.Length))
 
-        pomS = izvedi_ukazS("SELECT Locus_Name2 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
+        pomS = izvedi_ukazS("SELECT Locus_Name2 FROM Locus WHERE  Species = '" & sql_niz(tabela.Rows(0).Cells(3).Value) & "'")
         izvoz.Text = izvoz.Text + pomS + Space(Math.Max(1, 16 - pomS.Length))
 
-        pomS = izvedi_ukazS("SELECT Locus_Name3 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
+        pomS = izvedi_ukazS("SELECT Locus_Name3 FROM Locus WHERE  Species = '" & sql_niz(tabela.Rows(0).Cells(3).Value) & "'")
         izvoz.Text = izvoz.Text + pomS + Space(Math.Max(1, 16 - pomS.Length))
 
-        pomS = izvedi_ukazS("SELECT Locus_Name4 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
+        pomS = izvedi_ukazS("SELECT Locus_Name4 FROM Locus WHERE  Species = '" & sql_niz(tabela.Rows(0).Cells(3).Value) & "'")
         izvoz.Text = izvoz.Text + pomS + Space(Math.Max(1, 16 - pomS.Length))
 
-        pomS = izvedi_ukazS("SELECT Locus_Name5 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
+        pomS = izvedi_ukazS("SELECT Locus_Name5 FROM Locus WHERE  Species = '" & sql_niz(tabela.Rows(0).Cells(3).Value) & "'")
         izvoz.Text = izvoz.Text + pomS + Space(Math.Max(1, 16 - pomS.Length))
 
-        pomS = izvedi_ukazS("SELECT Locus_Name6 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
+        pomS = izvedi_ukazS("SELECT Locus_Name6 FROM Locus WHERE  Species = '" & sql_niz(tabela.Rows(0).Cells(3).Value) & "'")
         izvoz.Text = izvoz.Text + pomS + Space(Math.Max(1, 16 - pomS.Length))
 
-        pomS = izvedi_ukazS("SELECT Locus_Name7 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
+        pomS = izvedi_ukazS("SELECT Locus_Name7 FROM Locus WHERE  Species = '" & sql_niz(tabela.Rows(0).Cells(3).Value) & "'")
         izvoz.Text = izvoz.Text + pomS + Space(Math.Max(1, 16 - pomS.Length))
 
-        pomS = izvedi_ukazS("SELECT Locus_Name8 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
+        pomS = izvedi_ukazS("SELECT Locus_Name8 FROM Locus WHERE  Species = '" & sql_niz(tabela.Rows(0).Cells(3).Value) & "'")
         izvoz.Text = izvoz.Text + pomS + Space(Math.Max(1, 16 - pomS.Length))
 
-        pomS = izvedi_ukazS("SELECT Locus_Name9 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
+        pomS = izvedi_ukazS("SELECT Locus_Name9 FROM Locus WHERE  Species = '" & sql_niz(tabela.Rows(0).Cells(3).Value) & "'")
         izvoz.Text = izvoz.Text + pomS + Space(Math.Max(1, 16 - pomS.Length))
 
-        pomS = izvedi_ukazS("SELECT Locus_Name10 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
+        pomS = izvedi_ukazS("SELECT Locus_Name10 FROM Locus WHERE  Species = '" & sql_niz(tabela.Rows(0).Cells(3).Value) & "'")
         izvoz.Text = izvoz.Text + pomS + Space(Math.Max(1, 16 - pomS.Length))
 
-        pomS = izvedi_ukazS("SELECT Locus_Name11 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
+        pomS = izvedi_ukazS("SELECT Locus_Name11 FROM Locus WHERE  Species = '" & sql_niz(tabela.Rows(0).Cells(3).Value) & "'")
         izvoz.Text = izvoz.Text + pomS + Space(Math.Max(1, 16 - pomS.Length))
 
-        pomS = izvedi_ukazS("SELECT Locus_Name12 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
+        pomS = izvedi_ukazS("SELECT Locus_Name12 FROM Locus WHERE  Species = '" & sql_niz(tabela.Rows(0).Cells(3).Value) & "'")
         izvoz.Text = izvoz.Text + pomS + Space(Math.Max(1, 16 - pomS.Length))
 
-        pomS = izvedi_ukazS("SELECT Locus_Name13 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
+        pomS = izvedi_ukazS("SELECT Locus_Name13 FROM Locus WHERE  Species = '" & sql_niz(tabela.Rows(0).Cells(3).Value) & "'")
         izvoz.Text = izvoz.Text + pomS + Space(Math.Max(1, 16 - pomS.Length))
 
-        pomS = izvedi_ukazS("SELECT Locus_Name14 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
+        pomS = izvedi_ukazS("SELECT Locus_Name14 FROM Locus WHERE  Species = '" & sql_niz(tabela.Rows(0).Cells(3).Value) & "'")
         izvoz.Text = izvoz.Text + pomS + Space(Math.Max(1, 16 - pomS.Length))
 
-        pomS = izvedi_ukazS("SELECT Locus_Name15 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
+        pomS = izvedi_ukazS("SELECT Locus_Name15 FROM Locus WHERE  Species = '" & sql_niz(tabela.Rows(0).Cells(3).Value) & "'")
         izvoz.Text = izvoz.Text + pomS + Space(Math.Max(1, 16 - pomS.Length))
 
-        pomS = izvedi_ukazS("SELECT Locus_Name16 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
+        pomS = izvedi_ukazS("SELECT Locus_Name16 FROM Locus WHERE  Species = '" & sql_niz(tabela.Rows(0).Cells(3).Value) & "'")
         izvoz.Text = izvoz.Text + pomS + Space(Math.Max(1, 16 - pomS.Length))
 
-        pomS = izvedi_ukazS("SELECT Locus_Name17 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
+        pomS = izvedi_ukazS("SELECT Locus_Name17 FROM Locus WHERE  Species = '" & sql_niz(tabela.Rows(0).Cells(3).Value) & "'")
         izvoz.Text = izvoz.Text + pomS + Space(Math.Max(1, 16 - pomS.Length))
 
-        pomS = izvedi_ukazS("SELECT Locus_Name18 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
+        pomS = izvedi_ukazS("SELECT Locus_Name18 FROM Locus WHERE  Species = '" & sql_niz(tabela.Rows(0).Cells(3).Value) & "'")
         izvoz.Text = izvoz.Text + pomS + Space(Math.Max(1, 16 - pomS.Length))
 
-        pomS = izvedi_ukazS("SELECT Locus_Name19 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
+        pomS = izvedi_ukazS("SELECT Locus_Name19 FROM Locus WHERE  Species = '" & sql_niz(tabela.Rows(0).Cells(3).Value) & "'")
         izvoz.Text = izvoz.Text + pomS + Space(Math.Max(1, 16 - pomS.Length))
 
-        pomS = izvedi_ukazS("SELECT Locus_Name20 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
+        pomS = izvedi_ukazS("SELECT Locus_Name20 FROM Locus WHERE  Species = '" & sql_niz(tabela.Rows(0).Cells(3).Value) & "'")
         izvoz.Text = izvoz.Text + pomS + Space(Math.Max(1, 16 - pomS.Length))
 
-        pomS = izvedi_ukazS("SELECT Locus_Name21 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
+        pomS = izvedi_ukazS("SELECT Locus_Name21 FROM Locus WHERE  Species = '" & sql_niz(tabela.Rows(0).Cells(3).Value) & "'")
         izvoz.Text = izvoz.Text + pomS + Space(Math.Max(1, 16 - pomS.Length))
 
-        pomS = izvedi_ukazS("SELECT Locus_Name22 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
+        pomS = izvedi_ukazS("SELECT Locus_Name22 FROM Locus WHERE  Species = '" & sql_niz(tabela.Rows(0).Cells(3).Value) & "'")
         izvoz.Text = izvoz.Text + pomS + Space(Math.Max(1, 16 - pomS.Length))
 
-        pomS = izvedi_ukazS("SELECT Locus_Name23 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
+        pomS = izvedi_ukazS("SELECT Locus_Name23 FROM Locus WHERE  Species = '" & sql_niz(tabela.Rows(0).Cells(3).Value) & "'")
         izvoz.Text = izvoz.Text + pomS + Space(Math.Max(1, 16 - pomS.Length))
 
-        pomS = izvedi_ukazS("SELECT Locus_Name24 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
+        pomS = izvedi_ukazS("SELECT Locus_Name24 FROM Locus WHERE  Species = '" & sql_niz(tabela.Rows(0).Cells(3).Value) & "'")
         izvoz.Text = izvoz.Text + pomS + Space(Math.Max(1, 16 - pomS.Length))
 
-        pomS = izvedi_ukazS("SELECT Locus_Name25 FROM Locus WHERE  Species = '" & varen_niz(tabela.Rows(0).Cells(3).Value) & "'")
+        pomS = izvedi_ukazS("SELECT Locus_Name25 FROM Locus WHERE  Species = '" & sql_niz(tabela.Rows(0).Cells(3).Value) & "'")
         izvoz.Text = izvoz.Text + pomS + Space(Math.Max(1, 16 - pomS.Length))
 
         izvoz.Text = izvoz.Text + vbNewLine
@@ -129,7 +121,7 @@ Partial Public Class Form1
             ' two 8-wide alleles.
             vrstica = vrstica & tabela.Rows(i).Cells(0).Value & Space(Math.Max(1, 16 - tabela.Rows(i).Cells(0).Value.ToString.Length))
 
-            pomS = izvedi_ukazS("SELECT Population_Number FROM Population WHERE  Population_Code = '" & varen_niz(tabela.Rows(i).Cells(1).Value) & "'")
+            pomS = izvedi_ukazS("SELECT Population_Number FROM Population WHERE  Population_Code = '" & sql_niz(tabela.Rows(i).Cells(1).Value) & "'")
 
 
             ' The population number counts changes of population code between consecutive rows, so

@@ -5,7 +5,7 @@ Partial Public Class Form1
 
     Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
 
-        Dim i, j, k, loci, col, tmp1, tmp2, pomoz1, n, mx1 As Integer
+        Dim i, j, tmp1, tmp2, pomoz1, n, mx1 As Integer
         Dim m1, m2 As String
         Dim lokus As String
         Dim maks_1, maks_2 As Integer

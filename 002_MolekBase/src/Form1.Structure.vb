@@ -13,7 +13,6 @@ Partial Public Class Form1
         Dim pomS1 As String
         Dim pom_okp As Integer
         Dim vrstica As String
-        Dim mesto As Integer
 
 
         ' The check runs before the outputs are cleared, so a failed check leaves the previous
